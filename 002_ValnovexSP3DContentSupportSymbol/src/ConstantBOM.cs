@@ -1,7 +1,6 @@
 using System;
 using System.Text;
 using Valnovex.SP3D.Support.Middle;
-using Valnovex.SP3D.Support.Symbols;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.ReferenceData.Middle;
 using Valnovex.SP3D.Common.Middle.Services;

@@ -109,7 +109,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 
                     // The warning is only raised, not returned as an error, so the designation is
                     // still built from the clamped length.
-                    ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.ToDoMessageWarning, this.SmartPartLocalizer.GetString(389, "Length of the strut must be between " + LMin + " and " + LMax + ""));
+                    ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.ToDoMessageWarning, SmartPartLocalizer.GetString(389, "Length of the strut must be between " + LMin + " and " + LMax + ""));
 
                     // For example, a length of 0.45 with a range of 0.5 to 1.2 becomes 0.5.
                     if (l < LenMin)
@@ -155,7 +155,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             {
                 // The designation is assigned only as the last step, so any failure returns an
                 // empty string.
-                ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.ToDoMessageWarning, this.SmartPartLocalizer.GetString(408, "Error in BOMDescription of FSGBOM.cs."));
+                ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.ToDoMessageWarning, SmartPartLocalizer.GetString(408, "Error in BOMDescription of FSGBOM.cs."));
             }
             return bomDescription;
         }

@@ -31,7 +31,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             catch
             {
                 // Any failure returns an empty designation.
-                ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.ToDoMessageWarning, this.SmartPartLocalizer.GetString(408, "Error in BOMDescription of LAWBOM.cs."));
+                ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.ToDoMessageWarning, SmartPartLocalizer.GetString(408, "Error in BOMDescription of LAWBOM.cs."));
             }
             return bomDescription;
         }

@@ -4,10 +4,7 @@ using Valnovex.SP3D.Structure.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.ReferenceData.Middle;
 using Valnovex.SP3D.Support.Middle;
-using Valnovex.SP3D.Support.Middle.Services;
-using Valnovex.SP3D.Support.Symbols;
 using Valnovex.SP3D.Common.Middle;
-using Valnovex.SP3D.Support.Middle.Custom;
 
 namespace Valnovex.SP3D.Content.Support.Symbols
 {

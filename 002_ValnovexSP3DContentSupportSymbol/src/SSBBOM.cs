@@ -3,11 +3,7 @@ using System.Text;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.ReferenceData.Middle;
-using Valnovex.SP3D.Content.Support.Rules;
 using Valnovex.SP3D.Support.Middle;
-using Valnovex.SP3D.Support.Methods;
-using Valnovex.SP3D.Support.Methods.Services;
-using Valnovex.SP3D.Support.Middle.Services;
 namespace Valnovex.SP3D.Content.Support.Symbols
 {
 /// <summary>

@@ -5,7 +5,6 @@ using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.ReferenceData.Middle;
 using Valnovex.SP3D.Structure.Middle;
-using Valnovex.SP3D.Content.Support.Rules;
 using Valnovex.SP3D.Support.Middle;
 
 namespace Valnovex.SP3D.Content.Support.Symbols

@@ -5,7 +5,6 @@ using System.Text;
 //Need to reference SupportMiddleInteropWrapper
 using Valnovex.SP3D.Support.Middle;
 //Need to reference support.middle (previously .net3.5)
-using Valnovex.SP3D.Support.Middle.Service;
 //Need to reference common.middle
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
@@ -280,6 +279,9 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     ToDoListMessage = new Valnovex.SP3D.Common.Middle.Services.ToDoListMessage(ToDoMessageTypes.ToDoMessageTypeError, SmartPartLocalizer.GetString(196, "Error in adding EyeNut outputs"));
             }
         }
+        /// <summary>
+        /// A struct for storing parameters related to eye nut.
+        /// </summary>
         public struct EyeNutInputs
         {
 

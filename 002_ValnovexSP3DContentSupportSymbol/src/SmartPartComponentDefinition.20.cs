@@ -4,7 +4,6 @@ using Valnovex.SP3D.Support.Middle;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.ReferenceData.Middle;
-using Valnovex.SP3D.ReferenceData.Middle.ServerDataDefinitions;
 
 namespace Valnovex.SP3D.Content.Support.Symbols
 {
@@ -47,55 +46,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             }
         }
 
-        /// <summary>
-        /// Holds the block clamp dimensions in the order they are read from the symbol inputs. The
-        /// two shape fields are strings; every other field is a double, including the quantities
-        /// and locate-by values.
-        /// </summary>
-        public struct BlockClampInputs
-        {
-            public double Diameter1 { get; set; }
-            public double Diameter2 { get; set; }
-            public double RodTakeOut { get; set; }
-            public double Thickness1 { get; set; }
-            public double Length1 { get; set; }
-            public double Width1 { get; set; }
-            public double Thickness2 { get; set; }
-            public double Length2 { get; set; }
-            public double Width2 { get; set; }
-            public string MidPlateBotShape { get; set; }
-            public string MidPlateTopShape { get; set; }
-            public double Thickness3 { get; set; }
-            public double Length3 { get; set; }
-            public double Width3 { get; set; }
-            public double Thickness4 { get; set; }
-            public double Length4 { get; set; }
-            public double Width4 { get; set; }
-            public double Thickness5 { get; set; }
-            public double Length5 { get; set; }
-            public double Width5 { get; set; }
-            public double Width6 { get; set; }
-            public double Pin1Length { get; set; }
-            public double Pin1Diameter { get; set; }
-            public double Height1 { get; set; }
-            public double Height2 { get; set; }
-            public double Height3 { get; set; }
-            public double Offset1 { get; set; }
-            public double Offset2 { get; set; }
-            public double Offset3 { get; set; }
-            public double Offset4 { get; set; }
-            public double Multi1Qty { get; set; }
-            public double Multi1LocateBy { get; set; }
-            public double Multi1Location { get; set; }
-            public double Offset5 { get; set; }
-            public double Multi2Qty { get; set; }
-            public double Multi2LocateBy { get; set; }
-            public double Multi2Location { get; set; }
-            public double ShapeType { get; set; }
-            public double Thickness6 { get; set; }
-            public double Width7 { get; set; }
-            public double Width8 { get; set; }
-        }
 
         /// <summary>
         /// Reads 41 consecutive symbol inputs, from startIndex to startIndex + 40. The order of
@@ -167,37 +117,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
         #endregion
 
         #region Plate Helper
-        /// <summary>
-        /// Holds plate size plus the type, X, Y and radius of each corner (top-left, top-right,
-        /// bottom-left, bottom-right), and the curved-end values. Any value that cannot be read
-        /// stays 0.
-        /// </summary>
-        public struct PlateInputs
-        {
-            public double width1;
-            public double length1;
-            public double thickness1;
-            public int tlCornerType;
-            public double tlCornerX;
-            public double tlCornerY;
-            public double tlCornerRad;
-            public int trCornerType;
-            public double trCornerX;
-            public double trCornerY;
-            public double trCornerRad;
-            public int blCornerType;
-            public double blCornerX;
-            public double blCornerY;
-            public double blCornerRad;
-            public int brCornerType;
-            public double brCornerX;
-            public double brCornerY;
-            public double brCornerRad;
-            public double curvedEndRad;
-            public double curvedEndX;
-            public double curvedEndY;
-
-        }
 
         /// <summary>
         /// Looks up a named plate shape in the active plant catalog and copies its dimensions and

@@ -7,11 +7,6 @@ using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.ReferenceData.Middle;
 using Valnovex.SP3D.Support.Middle;
-using Valnovex.SP3D.Support.Middle.SmartClass;
-using Valnovex.SP3D.Support.Middle.Utilities;
-using Valnovex.SP3D.Support.Data;
-using Valnovex.SP3D.Content.Support.RuleSystem;
-using Valnovex.SP3D.Content.Support.Services;
 using Valnovex.SP3D.Structure.Middle;
 using Valnovex.SP3D.Structure.Middle.Services;
 

@@ -4,8 +4,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols {
     using Valnovex.SP3D.Common.Middle;
     using Valnovex.SP3D.Common.Middle.Services;
     using Valnovex.SP3D.ReferenceData.Middle;
-    using Valnovex.SP3D.Support.Content.Hanger.Services;
-    using Valnovex.SP3D.Support.Content.HangerUtilities.Services;
     using Valnovex.SP3D.Support.Middle;
 
     public partial class SmartPartComponentDefinition : HangerComponentSymbolDefinition

@@ -5,11 +5,8 @@ using System.Text;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.ReferenceData.Middle;
-using Valnovex.SP3D.ReferenceData.Middle.Support;
 using Valnovex.SP3D.Structure.Middle;
-using Valnovex.SP3D.Structure.Middle.Support;
 using Valnovex.SP3D.Support.Middle;
-using Valnovex.SP3D.Support.Middle.Hanger;
 
 namespace Valnovex.SP3D.Content.Support.Symbols
 {

@@ -1,13 +1,8 @@
 using Valnovex.SP3D.Common.Middle;
-using Valnovex.SP3D.Common.Middle.PropertyChangeActions;
 using Valnovex.SP3D.Common.Middle.Services;
-using Valnovex.SP3D.Content.Support.Middle;
 using Valnovex.SP3D.Content.Support.Symbols;
-using Valnovex.SP3D.Inputs.Middle;
 using Valnovex.SP3D.ReferenceData.Middle;
 using Valnovex.SP3D.Support.Middle;
-using Valnovex.SP3D.SupportingItems.Middle;
-using SmartPlantStructureMiddle;
 using System;
 using System.Linq;
 

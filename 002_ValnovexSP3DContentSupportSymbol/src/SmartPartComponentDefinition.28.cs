@@ -6,7 +6,6 @@ using System.Linq;
 using System.Text;
 using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.Structure.Middle;
-using Valnovex.SP3D.Services.Middle;
 
 namespace Valnovex.SP3D.Content.Support.Symbols
 {

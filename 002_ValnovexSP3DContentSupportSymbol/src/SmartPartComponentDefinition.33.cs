@@ -6,8 +6,6 @@ using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.ReferenceData.Middle;
 using Valnovex.SP3D.Support.Middle;
-using Valnovex.SP3D.Support.Middle.Services;
-using Valnovex.SP3D.Support.Middle.Services.External;
 
 
 
@@ -181,7 +179,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     Q = Z / Math.Tan(rad2 * Math.PI / 180);                                                 // station2
                 }
 
-                ICurve assy;
+                Projection3d assy;
                 // Both inner-side branches are skipped when rod2ToVert equals the platform radius
                 // exactly; such a profile is drawn by the else branch with L, Rx, Q and Z still
                 // zero.

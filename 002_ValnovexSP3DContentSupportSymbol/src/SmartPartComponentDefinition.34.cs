@@ -7,9 +7,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
     using Valnovex.SP3D.Common.Middle;
     using Valnovex.SP3D.Support.Middle;
     using Valnovex.SP3D.Common.Middle.Services;
-    using Valnovex.SP3D.Support.Middle.Part;
-    using Valnovex.SP3D.ReferenceData.Middle.Part;
-    using Valnovex.SP3D.Support.Middle.Service;
 
     /// <summary>
     /// Recreate support smart parts using rules and ORS instead of built in code

@@ -134,19 +134,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             return mysInputs;
         }
 
-        /// <summary>
-        /// A struct for storing parameters related to eye nut.
-        /// </summary>
-        public struct EyeNutInputs
-        {
-            public double InnerWidth1;
-            public double InnerWidth2;
-            public double InnerLength1;
-            public double InnerLength2;
-            public double Thickness1;
-            public double OverLength1;
-            public NutInputs Nut;
-        }
 
         /// <summary>
         /// Returns eye nut parameters as a struct containing the user-specified values retrieved from catalog.

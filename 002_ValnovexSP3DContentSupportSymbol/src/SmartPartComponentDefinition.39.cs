@@ -2,7 +2,6 @@ using System;
 using System.Collections.ObjectModel;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
-using Valnovex.SP3D.Content.Support.Rules;
 using Valnovex.SP3D.Support.Middle;
 using Valnovex.SP3D.ReferenceData.Middle;
 

@@ -2,7 +2,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 {
     using Valnovex.SP3D.Common.Middle;
     using Valnovex.SP3D.Common.Middle.Services;
-    using Valnovex.SP3D.Common.Middle.Support;
     using Valnovex.SP3D.ReferenceData.Middle;
     using Valnovex.SP3D.Support.Middle;
     using System.Collections.Generic;

@@ -4,8 +4,6 @@ using System.Data;
 using System.Linq;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
-using Valnovex.SP3D.Content.Support.HelperClasses.Middle;
-using Valnovex.SP3D.Content.Support.Middle;
 using Valnovex.SP3D.ReferenceData.Middle;
 using Valnovex.SP3D.Support.Middle;
 

@@ -1,10 +1,7 @@
 using System.Collections.Generic;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Support.Middle;
-using Valnovex.SP3D.Support.Middle.Hanger.CustomPoint;
-using Valnovex.SP3D.Support.Middle.Hanger.Settings;
 using Valnovex.SP3D.Common.Middle.Services;
-using Valnovex.SP3D.SmartPlantStructure.Middle.CustomPoint;
 using StructEssentials = Valnovex.SP3D.Structure.Middle;
 
 namespace Valnovex.SP3D.Content.Support.Symbols

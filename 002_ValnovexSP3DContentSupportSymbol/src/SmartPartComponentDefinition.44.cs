@@ -4,9 +4,7 @@ using System.Text;
 using Valnovex.SP3D;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
-using Valnovex.SP3D.Content.Support.Middle;
 using Valnovex.SP3D.Support.Middle;
-using Valnovex.SP3D.Support.Middle.Symbols;
 
 namespace Valnovex.SP3D.Content.Support.Symbols
 {
@@ -64,7 +62,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     if (strutA.gap1 > 0)
                     {
                         geometryHelper.SetOrientation(new Vector(1, 0, 0), new Vector(0, 1, 0));
-                        Projection3d leftTop = geometryHelper.CreateArc(null, strutA.diameter1 / 2, Math.PI);
+                        Arc3d leftTop = geometryHelper.CreateArc(null, strutA.diameter1 / 2, Math.PI);
 
                         matrix1 = new Matrix4X4();
                         matrix1.Rotate(Math.PI , new Vector(0, 0, 1));
@@ -116,7 +114,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 
                         collection = new Collection<ICurve>();
                         geometryHelper = new SymbolGeometryHelper();
-                        Projection3d stud4 = geometryHelper.CreateArc(null, strutA.diameter1 / 2, Math.PI);
+                        Arc3d stud4 = geometryHelper.CreateArc(null, strutA.diameter1 / 2, Math.PI);
 
                         matrix1 = new Matrix4X4();
                         matrix1.Rotate(Math.PI, new Vector(0, 0, 1));
@@ -168,7 +166,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     {
                         // Without a gap, a single plate of thickness1 is centred on the axis.
                         geometryHelper.SetOrientation(new Vector(1, 0, 0), new Vector(0, 1, 0));
-                        Projection3d leftTop = geometryHelper.CreateArc(null, strutA.diameter1 / 2, Math.PI);
+                        Arc3d leftTop = geometryHelper.CreateArc(null, strutA.diameter1 / 2, Math.PI);
 
                         matrix1 = new Matrix4X4();
                         matrix1.Rotate(Math.PI , new Vector(0, 0, 1));

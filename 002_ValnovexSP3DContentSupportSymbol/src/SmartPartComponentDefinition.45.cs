@@ -7,8 +7,6 @@ using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.Support.Middle;
 using Valnovex.SP3D.ReferenceData.Middle;
 using Valnovex.SP3D.ReferenceData.Middle.Services;
-using Valnovex.SP3D.Content.Support.Support;
-using Valnovex.SP3D.Support.Middle.SmartPart;
 
 namespace Valnovex.SP3D.Content.Support.Symbols
 {

@@ -5,9 +5,6 @@ using Valnovex.SP3D.ReferenceData.Middle;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.Support.Middle;
-using Valnovex.SP3D.Support.Middle.Hanger;
-using Valnovex.SP3D.Support.Middle.Events;
-using Valnovex.SP3D.Support.Service;
 using Valnovex.SP3D.Structure.Middle.Services;
 namespace Valnovex.SP3D.Content.Support.Symbols
 {

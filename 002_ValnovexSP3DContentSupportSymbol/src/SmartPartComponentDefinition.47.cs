@@ -2,20 +2,15 @@ using System;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.Content.Support;
-using Valnovex.SP3D.Content.Support.Rules;
 using Valnovex.SP3D.Content.Support.Symbols;
 using Valnovex.SP3D.Support.Middle;
-using Valnovex.SP3D.Support.Middle.Internal;
-using StructureComidtyStandards = Valnovex.SP3D.Content.Support.StructureComidtyStandards;
 using Valnovex.SP3D.ReferenceData.Middle;
 using Valnovex.SP3D.Structure.Middle;
 using System.Collections;
 using System.Collections.Generic;
-using Valnovex.SP3D.Common.Middle.Exceptions;
 using Valnovex.SP3D.Structure.Middle.Services;
 using System.Collections.ObjectModel;
 using System.Text;
-using Valnovex.SP3D.Content.Support.ModelItems;
 
 namespace Valnovex.SP3D.Content.Support.Symbols
 {

@@ -5,7 +5,6 @@ using System.Text;
 
 using Valnovex.SP3D.Support.Middle;
 using Valnovex.SP3D.Common.Middle;
-using Valnovex.SP3D.Content.Support.Rules;
 using Valnovex.SP3D.ReferenceData.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 using System.Collections.ObjectModel;

@@ -1,6 +1,5 @@
 using System;
 using Valnovex.SP3D.Support.Middle;
-using Valnovex.SP3D.Support.Middle.Events;
 using Valnovex.SP3D.ReferenceData.Middle;
 using Valnovex.SP3D.Common.Middle;
 
@@ -133,71 +132,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             public Int32 HeadType;
             public Double HeadThickness;
             public Double HeadWidth;
-        }
-        /// <summary>
-        /// One row of repeated bolts. The offset, quantity, locate-by mode and location are all
-        /// Doubles, and other inputs embed this struct once per row.
-        /// </summary>
-        public struct BoltRowInputs
-        {
-            public Double Offset;
-            public Double MultiQty;
-            public Double MultiLocateBy;
-            public Double MultiLocation;
-        }
-        /// <summary>
-        /// Clevis hanger inputs. The top and bottom shapes are integer codes, and the Pin1 and Pin2
-        /// fields size two separate pins.
-        /// </summary>
-        public struct ClevisHangerInputs
-        {
-            public Double Angle1;
-            public Int32 ClevisTopShp;
-            public Int32 ClevisBotShp;
-            public Double RodTakeOut;
-            public Double Height1;
-            public Double Diameter1;
-            public Double Width1;
-            public Double Thickness1;
-            public Double Width2;
-            public Double Thickness2;
-            public Double Pin1Diameter;
-            public Double Pin1Length;
-            public Double Height2;
-            public Double Height3;
-            public Double Height4;
-            public Double Length1;
-            public Double Length2;
-            public Double Length3;
-            public Double Height5;
-            public Double Height6;
-            public Double Height7;
-            public Double Thickness3;
-            public Double Height8;
-            public Double Thickness4;
-            public Double Pin2Diameter;
-            public Double Pin2Length;
-            public Double Diameter2;
-        }
-        /// <summary>
-        /// Clevis inputs, with the nut embedded by value. The lower-case field names nut and
-        /// thickness3 differ from the naming used elsewhere and must be spelled exactly as
-        /// declared.
-        /// </summary>
-        public struct ClevisInputs
-        {
-            public NutInputs nut;
-            public Double Opening1;
-            public Double Diameter2;
-            public Double Thickness2;
-            public Double Gap2;
-            public Double Width3;
-            public Double thickness3;
-            public Double Gap3;
-            public Double OverLength1;
-            public Double OverLength2;
-            public Double Pin1Diameter;
-            public Double Pin1Length;
         }
         /// <summary>
         /// Aggregate inputs for a constant-type assembly. It embeds many plate, pin, nut, rod,
@@ -383,19 +317,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             public Double Length;
             public Double Thickness;
         }
-        /// <summary>
-        /// Eye nut inputs, with the nut embedded by value.
-        /// </summary>
-        public struct EyeNutInputs
-        {
-            public Double InnerWidth1;
-            public Double InnerWidth2;
-            public Double InnerLength1;
-            public Double InnerLength2;
-            public Double Thickness1;
-            public Double OverLength1;
-            public NutInputs Nut;
-        }
         public struct GripClampInputs
         {
             public Double Diameter1;
@@ -481,26 +402,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             public Double EndX;
             public Double EndY;
             public Double EndZ;
-        }
-        /// <summary>
-        /// Malleable beam clamp inputs. The nut and eye-nut shapes are strings, and the
-        /// configuration is an Int32.
-        /// </summary>
-        public struct MalleableBeamClampInputs
-        {
-            public Int32 MalleableConfig;
-            public Double TopWidth;
-            public Double Depth;
-            public Double Thickness;
-            public String NutShape;
-            public String EyeNutShape;
-            public Double RodTakeOut;
-            public Double Angle;
-            public Double OverLength;
-            public Double Pin1Diameter;
-            public Double Pin1Length;
-            public Double Pin2Diameter;
-            public Double Pin2Length;
         }
         /// <summary>
         /// Generic nut-like shape, reused for nuts, casings, column ends and strut end shapes.
@@ -678,11 +579,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             public Double overLength2;
             public Double length1;
         }  
-        public struct RodInputs
-        {
-            public Double RodDiameter;
-            public Double RodTakeOut;
-        }
         /// <summary>
         /// Route port placement relative to the pipe. RPAdjustPlateLength is an Int64, unlike the
         /// Int32 codes used elsewhere.

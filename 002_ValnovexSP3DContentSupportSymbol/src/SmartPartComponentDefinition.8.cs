@@ -3,9 +3,7 @@ using System.Text;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.ReferenceData.Middle;
-using Valnovex.SP3D.Content.Support.Rules;
 using Valnovex.SP3D.Content.Support;
-using Valnovex.SP3D.Support.Middle.Hanger;
 using Valnovex.SP3D.Support.Middle;
 namespace Valnovex.SP3D.Content.Support.Symbols
 {

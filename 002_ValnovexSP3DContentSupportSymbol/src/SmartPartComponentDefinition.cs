@@ -5,7 +5,6 @@ using Valnovex.SP3D.Support.Middle;
 using Valnovex.SP3D.Common.Middle;
 using System.Collections.ObjectModel;
 using Valnovex.SP3D.ReferenceData.Middle;
-using Valnovex.SP3D.SupportMiddle;
 using Valnovex.SP3D.Structure.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 

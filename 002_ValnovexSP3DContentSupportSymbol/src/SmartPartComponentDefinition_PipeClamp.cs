@@ -1,7 +1,6 @@
 using System.Collections.Generic;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
-using Valnovex.SP3D.ReferenceData.Middle.Extensions;
 using Valnovex.SP3D.Support.Middle;
 using Valnovex.SP3D.Structure.Middle;
 

@@ -36,7 +36,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             {
                 // Any missing property, including finish under IJOAhsWZNFinish, returns an empty
                 // designation.
-                ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.ToDoMessageWarning, this.SmartPartLocalizer.GetString(408, "Error in BOMDescription of ZLVBOM.cs."));
+                ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.ToDoMessageWarning, SmartPartLocalizer.GetString(408, "Error in BOMDescription of ZLVBOM.cs."));
             }
             return bomDescription;
         }

@@ -36,7 +36,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             catch
             {
                 // Any missing property returns an empty designation together with this warning.
-                ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.ToDoMessageWarning, this.SmartPartLocalizer.GetString(408, "Error in BOMDescription of ZRMBOM.cs."));
+                ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.ToDoMessageWarning, SmartPartLocalizer.GetString(408, "Error in BOMDescription of ZRMBOM.cs."));
             }
             return bomDescription;
         }

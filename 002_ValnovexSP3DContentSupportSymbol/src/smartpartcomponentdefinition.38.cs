@@ -1,13 +1,10 @@
 using System;
 using System.Runtime.InteropServices;
 using System.Collections.ObjectModel;
-using Valnovex.SP3D.Content.Support.Rules;
 using Valnovex.SP3D.Common.Middle;
 using Valnovex.SP3D.Common.Middle.Services;
 using Valnovex.SP3D.Support.Middle;
 using Valnovex.SP3D.ReferenceData.Middle;
-using Valnovex.SP3D.ReferenceData.Middle.Exceptions;
-using Valnovex.SP3D.Support.Middle.Exceptions;
 using System.Resources;
 using Valnovex.SP3D.Structure.Middle.Services;
 namespace Valnovex.SP3D.Content.Support.Symbols

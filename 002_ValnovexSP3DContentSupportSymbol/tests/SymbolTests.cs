@@ -1,0 +1,131 @@
+using System;
+using System.Linq;
+using Valnovex.SP3D.Common.Middle;
+using Valnovex.SP3D.Common.Middle.Services;
+using Valnovex.SP3D.Support.Middle;
+using Xunit;
+
+namespace Valnovex.SP3D.Content.Support.Symbols.Tests
+{
+    public class SymbolTests
+    {
+        private static void AssertAt(Position p, double x, double y, double z)
+        {
+            Assert.Equal(x, p.X, 6); Assert.Equal(y, p.Y, 6); Assert.Equal(z, p.Z, 6);
+        }
+
+        [Fact]
+        public void GripClamp_PlacesHoleBelowTheTopAndBuildsRodsAndPlates()
+        {
+            var placed = new Placed("GripClamp-100");
+            var symbol = new GripClamp();
+            var outputs = placed.Run(symbol);
+
+            Assert.Null(symbol.ToDoListMessage);
+            AssertAt(Placed.Port(outputs, "Hole").Origin, 0, 0, 0.2 - 0.03);
+            Assert.Equal(11, outputs.Count);
+            ((ICustomWeightCG)symbol).EvaluateWeightCG(placed.Component);
+            Assert.Equal(1.5, placed.Component.Weight);
+            AssertAt(placed.Component.CenterOfGravity, 0, 0, 0.1);
+        }
+
+        [Fact]
+        public void OneStdOneHole_PutsThePortOnThePlateCentreAndTurnsTheHole()
+        {
+            var outputs = new Placed("Plate-OneHole").Run(new OneStdOneHole());
+
+            AssertAt(Placed.Port(outputs, "Port1").Origin, 0.1, 0.05, 0.01);
+            var hole = Placed.Port(outputs, "Hole1");
+            AssertAt(hole.Origin, 0.05, 0.02, 0.005);
+            Assert.Equal(-1, hole.ZAxis.Z, 6);
+        }
+
+        [Fact]
+        public void RoutePort_ShiftsTheRoutePortByThePipeChord()
+        {
+            var outputs = new Placed("Plate-RoutePort").Run(new RoutePort());
+
+            // Diameter 0.2 at 0.06 from the centre line: 0.1 - sqrt(0.01 - 0.0036) = 0.02.
+            AssertAt(Placed.Port(outputs, "Route").Origin, 0.15, -0.1 + 0.02, 0.06);
+            AssertAt(Placed.Port(outputs, "Port2").Origin, 0.15, 0.075, 0.01);
+        }
+
+        [Fact]
+        public void TwoStandardPort_LiftsTheSecondPortOntoThePlateAndTurnsIt()
+        {
+            var outputs = new Placed("Plate-TwoPorts").Run(new TwoStandardPort());
+
+            AssertAt(Placed.Port(outputs, "Port1").Origin, 0.125, 0.125, 0);
+            var port2 = Placed.Port(outputs, "Port2");
+            AssertAt(port2.Origin, 0.125, 0.125, 0.02);
+            Assert.Equal(1, port2.XAxis.Y, 6);
+            Assert.IsType<Projection3d>(outputs["Plate"]);
+        }
+
+        [Fact]
+        public void VariableTypeB_PlacesPortsFromHeightAndTravel()
+        {
+            var symbol = new VariableTypeB();
+            var outputs = new Placed("Spring-VarB").Run(symbol);
+
+            Assert.Null(symbol.ToDoListMessage);
+            AssertAt(Placed.Port(outputs, "Hole").Origin, 0, 0, 0.3 / 2 + 0.05);
+            Assert.True(outputs.ContainsKey("Casing"));
+            Assert.True(outputs.ContainsKey("ColumnROD"));
+        }
+
+        [Fact]
+        public void VariableTypeB_WithoutSpringRate_StopsWithItsError()
+        {
+            var placed = new Placed("Spring-VarB");
+            placed.Part.SetPropertyValue(0.0, "IJUAhsSpringRate", "SpringRate");
+            var symbol = new VariableTypeB();
+            var outputs = placed.Run(symbol);
+
+            Assert.Equal(ToDoMessageTypes.ToDoMessageError, symbol.ToDoListMessage.Type);
+            Assert.Equal("The Spring Rate must be greater than zero.", symbol.ToDoListMessage.Text);
+            Assert.Equal(0, outputs.Count);
+        }
+
+        [Fact]
+        public void YokeClamp_PutsThePinAtTheRodTakeOut()
+        {
+            var outputs = new Placed("YokeClamp-150").Run(new YokeClamp());
+
+            AssertAt(Placed.Port(outputs, "Pin").Origin, 0, 0, 0.2);
+            Assert.True(outputs.ContainsKey("YokeClampPinCylinder"));
+        }
+
+        [Fact]
+        public void YokeClamp_WithoutLength4_ReportsItAndBuildsNothing()
+        {
+            var placed = new Placed("YokeClamp-150");
+            placed.Part.SetPropertyValue(0.0, "IJUAhsYokeClamp", "Length4");
+            var symbol = new YokeClamp();
+            var outputs = placed.Run(symbol);
+
+            Assert.Equal("Length4 Should not be less then or equal to Zero", symbol.ToDoListMessage.Text);
+            Assert.Equal(0, outputs.Count);
+        }
+
+        [Fact]
+        public void SpreaderBeam_TakesWeightAndCgFromTheCatalog()
+        {
+            var placed = new Placed("SpreaderBeam-1");
+            new SpreaderBeam().EvaluateWeightCG(placed.Component);
+
+            Assert.Equal(40, placed.Component.Weight);
+            AssertAt(placed.Component.CenterOfGravity, 0.5, 0, 0.05);
+        }
+
+        [Fact]
+        public void WeightCG_WithMissingValues_UsesZero()
+        {
+            var placed = new Placed("Plate-RoutePort");
+            new RoutePort().EvaluateWeightCG(placed.Component);
+
+            Assert.Equal(3.2, placed.Component.Weight);
+            AssertAt(placed.Component.CenterOfGravity, 0, 0, 0);
+        }
+    }
+}

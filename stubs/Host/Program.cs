@@ -1,0 +1,26 @@
+// Stand-in host of the CAD system: starts the project's parts outside the CAD system.
+using System;
+
+namespace Valnovex.SP3D.StandIn.Host
+{
+    public static class Program
+    {
+        private const string Usage = "usage: Host symbol <data.xml> <part name> [Name=value ...]\n" +
+                                     "       Host command <data.xml>";
+
+        [STAThread]
+        public static int Main(string[] args)
+        {
+            if (Environment.GetEnvironmentVariable("STANDIN_TRACE") != null)
+                AppDomain.CurrentDomain.FirstChanceException += (s, e) => Console.Error.WriteLine("trace: " + e.Exception.GetType().Name + ": " + e.Exception.Message + "\n" + new System.Diagnostics.StackTrace(1, true).ToString().Split('\n')[0]);
+            if (args.Length >= 3 && args[0] == "symbol")
+            {
+                string[] values = new string[args.Length - 3];
+                Array.Copy(args, 3, values, 0, values.Length);
+                return SymbolMode.Run(args[1], args[2], values, Console.Out);
+            }
+            Console.Error.WriteLine(Usage);
+            return 2;
+        }
+    }
+}
