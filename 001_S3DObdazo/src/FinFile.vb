@@ -19,6 +19,10 @@ Public Class FinFile
         SupportFound
         ComponentsPlaced
         ComponentsPlaceInError
+        ''' <summary>
+        ''' No status: the file has not been classified.
+        ''' </summary>
+        NA
     End Enum
     ''' <summary>
     ''' Catalog data for one part number from the PARTS list. count is the quantity still to place:
@@ -271,6 +275,8 @@ Public Class FinFile
                     Return Drawing.Color.Green
                 Case FINStatus.ComponentsPlaceInError
                     Return Drawing.Color.DarkRed
+                Case FINStatus.NA
+                    Return Drawing.Color.Gray
             End Select
             Return Drawing.Color.Yellow
         End Get

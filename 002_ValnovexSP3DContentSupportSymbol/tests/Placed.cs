@@ -6,6 +6,9 @@ using Valnovex.SP3D.ReferenceData.Middle.Services;
 using Valnovex.SP3D.StandIn;
 using Valnovex.SP3D.Support.Middle;
 
+// The stand-in CAD system has one active plant per process, so tests run one at a time.
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
+
 namespace Valnovex.SP3D.Content.Support.Symbols.Tests
 {
     /// <summary>A component of a catalog part of the sample plant, placed as the CAD system places it.</summary>

@@ -216,6 +216,7 @@ namespace Valnovex.SP3D.Common.Middle
             {
                 var copy = p.WithValue(p.ObjectValue);
                 copy.PropertyInfo = p.PropertyInfo;
+                properties.RemoveAll(o => o.PropertyInfo.InterfaceInfo.Name == p.PropertyInfo.InterfaceInfo.Name && o.PropertyInfo.Name == p.PropertyInfo.Name);
                 properties.Add(copy);
             }
         }

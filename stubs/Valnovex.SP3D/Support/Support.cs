@@ -171,6 +171,10 @@ namespace Valnovex.SP3D.Support.Middle
         public DesignSupport(BusinessObject system, Collection<RouteFeature> routes, Collection<BusinessObject> supportingObjects, Position position)
             : this(null, position, new Vector(1, 0, 0), new Vector(0, 1, 0), supportingObjects)
         {
+            // A new support gets the interfaces of the catalog's "DesignSupport" object, if there is one.
+            var catalog = MiddleServiceProvider.SiteMgr.ActiveSite.ActivePlant.PlantCatalog;
+            var template = catalog.Objects.FirstOrDefault(o => o.Name == "DesignSupport");
+            if (template != null) CopyPropertiesFrom(template);
             foreach (var r in routes) Relate("SupportedObjects", "Route", r);
             ((SystemObject)system).AddChild(this);
             MiddleServiceProvider.SiteMgr.ActiveSite.ActivePlant.PlantModel.Add(this);

@@ -1,0 +1,78 @@
+Imports System.Reflection
+Imports Valnovex.SP3D.Common.Client.Services
+Imports Valnovex.SP3D.Common.Middle
+Imports Valnovex.SP3D.StandIn
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Test helper: the stand-in plant, the command as the CAD system starts it, and answers to the
+''' modal dialogs the command opens.
+''' </summary>
+Public Module Cad
+
+    Public ReadOnly DataDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data")
+
+    ''' <summary>
+    ''' Loads the sample plant with a fresh client state and a fresh configuration directory.
+    ''' </summary>
+    Public Function LoadPlant() As String
+        ClientServiceProvider.Reset()
+        ModelFile.Load(Path.Combine(DataDir, "sample-plant.xml"))
+        FinFile.TestIndex = -1
+        For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList
+            oForm.Dispose()
+        Next
+        Dim sConfig As String = Path.Combine(Path.GetTempPath(), "obdazo-test-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(sConfig)
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", sConfig)
+        Return sConfig
+    End Function
+
+    Public Function ModelObject(ByVal sName As String) As BusinessObject
+        Return Valnovex.SP3D.Common.Middle.Services.MiddleServiceProvider.SiteMgr.ActiveSite.ActivePlant.PlantModel.AllObjects.First(Function(o) o.Name = sName)
+    End Function
+
+    ''' <summary>
+    ''' Starts the command with the named objects in the select set and returns its main form.
+    ''' </summary>
+    Public Function StartCommand(ByRef oCommand As Obdazo, ByVal ParamArray selectNames() As String) As frmWitz
+        For Each sName As String In selectNames
+            ClientServiceProvider.SelectSet.SelectedObjects.Add(ModelObject(sName))
+        Next
+        oCommand = New Obdazo
+        oCommand.Start()
+        Return Application.OpenForms.OfType(Of frmWitz).Single
+    End Function
+
+    ''' <summary>
+    ''' Calls a handler or method of obj that the test can't reach otherwise.
+    ''' </summary>
+    Public Function Run(ByVal obj As Object, ByVal sMethod As String, ByVal ParamArray args() As Object) As Object
+        Return obj.GetType.GetMethod(sMethod, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(obj, args)
+    End Function
+
+    ''' <summary>
+    ''' The next time a modal form whose type name ends with sFormType shows, action runs on it.
+    ''' </summary>
+    Public Sub WhenShown(ByVal sFormType As String, ByVal action As Action(Of Form))
+        Dim oTimer As New Timer With {.Interval = 50}
+        AddHandler oTimer.Tick, Sub()
+                                    Dim oForm As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType.Name.EndsWith(sFormType))
+                                    If oForm Is Nothing Then Return
+                                    oTimer.Stop()
+                                    action(oForm)
+                                End Sub
+        oTimer.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next message box with result and keeps its text.
+    ''' </summary>
+    Public Sub AnswerMessageBox(ByVal result As DialogResult, Optional ByVal texts As List(Of String) = Nothing)
+        WhenShown("MessageBoxForm", Sub(f)
+                                        If texts IsNot Nothing Then texts.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                                        f.DialogResult = result
+                                    End Sub)
+    End Sub
+End Module
