@@ -460,7 +460,10 @@ Public Class frmParameter
         If oP.bReadOnly Then Return
         If mEditor Is Nothing Then mEditor = New frmParamsEdit2
         Dim sMsg As String = "", sNewValue As String = ""
-        Select Case mEditor.Edit(sMsg, oP, oP.FormatValue(oP.Value), sNewValue, oP.oUnit)
+        Dim iResult As Integer = mEditor.Edit(sMsg, oP, oP.FormatValue(oP.Value), sNewValue, oP.oUnit)
+        ' The editor ends by hiding itself; under Mono this list then stays disabled.
+        Enabled = True
+        Select Case iResult
             Case -1
                 MessageBox.Show(sMsg, oP.Name)
             Case 1

@@ -14,10 +14,25 @@ Public Module Cad
     Public ReadOnly DataDir As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data")
 
     ''' <summary>
+    ''' Exceptions that reached the message loop, as the host catches and logs them.
+    ''' </summary>
+    Public ReadOnly Unhandled As New List(Of Exception)
+
+    Sub New()
+        Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
+        AddHandler Application.ThreadException, Sub(s, e) Unhandled.Add(e.Exception)
+    End Sub
+
+    ''' <summary>
     ''' Loads the sample plant with a fresh client state and a fresh configuration directory.
     ''' </summary>
     Public Function LoadPlant() As String
         ClientServiceProvider.Reset()
+        Unhandled.Clear()
+        For Each oTimer As Timer In Waiting
+            oTimer.Dispose()
+        Next
+        Waiting.Clear()
         ModelFile.Load(Path.Combine(DataDir, "sample-plant.xml"))
         FinFile.TestIndex = -1
         For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList
@@ -52,11 +67,14 @@ Public Module Cad
         Return obj.GetType.GetMethod(sMethod, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(obj, args)
     End Function
 
+    Private ReadOnly Waiting As New List(Of Timer)
+
     ''' <summary>
     ''' The next time a modal form whose type name ends with sFormType shows, action runs on it.
     ''' </summary>
     Public Sub WhenShown(ByVal sFormType As String, ByVal action As Action(Of Form))
         Dim oTimer As New Timer With {.Interval = 50}
+        Waiting.Add(oTimer)
         AddHandler oTimer.Tick, Sub()
                                     Dim oForm As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType.Name.EndsWith(sFormType))
                                     If oForm Is Nothing Then Return
@@ -75,4 +93,24 @@ Public Module Cad
                                         f.DialogResult = result
                                     End Sub)
     End Sub
+End Module
+
+Public Module Config
+    ''' <summary>
+    ''' Writes the configuration file the command reads at its start.
+    ''' </summary>
+    Public Sub WriteConfig(ByVal sConfigHome As String, ByVal ParamArray keyValues() As String)
+        Dim sDir As String = Path.Combine(sConfigHome, "S3DObdazo")
+        Directory.CreateDirectory(sDir)
+        Dim oDoc As New XDocument(New XElement("Parameters"))
+        For i As Integer = 0 To keyValues.Length - 1 Step 2
+            oDoc.Root.Add(New XElement("Parameter", New XAttribute("key", keyValues(i)), keyValues(i + 1)))
+        Next
+        oDoc.Save(Path.Combine(sDir, "S3DObdazo.config.xml"))
+    End Sub
+
+    Public Function ReadConfig(ByVal sConfigHome As String, ByVal sKey As String) As String
+        Return XDocument.Load(Path.Combine(sConfigHome, "S3DObdazo", "S3DObdazo.config.xml")).Root.Elements("Parameter").
+            Where(Function(e) e.@key = sKey).Select(Function(e) e.Value).SingleOrDefault
+    End Function
 End Module

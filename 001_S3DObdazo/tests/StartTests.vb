@@ -18,3 +18,23 @@ Public Class StartTests
     End Sub
 
 End Class
+
+Public Class StartImportTests
+    <Fact>
+    Public Sub Start_OnTheImportTab_ListsTheStkFilesOfTheStartImportDirectory()
+        Dim sConfig As String = LoadPlant()
+        Dim sDir As String = Path.Combine(sConfig, "stk")
+        Directory.CreateDirectory(Path.Combine(sDir, "sub"))
+        File.Copy(Path.Combine(DataDir, "stk", "S-100.stk"), Path.Combine(sDir, "sub", "S-100.stk"))
+        File.WriteAllText(Path.Combine(sDir, "other.txt"), "")
+        WriteConfig(sConfig, "ActualTab", "1", "StartImportDirectory", sDir)
+
+        Dim oForm As frmWitz = StartCommand(Nothing)
+
+        Assert.Same(oForm.Import, oForm.TabControl1.SelectedTab)
+        Dim oNode As TreeNode = oForm.trvFINFiles.Nodes.Cast(Of TreeNode).Single
+        Assert.Equal(Path.Combine(sDir, "sub", "S-100.stk"), oNode.Text)
+        Assert.Equal(Color.Blue, oNode.ForeColor)
+        oForm.Close()
+    End Sub
+End Class

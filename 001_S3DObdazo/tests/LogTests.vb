@@ -1,0 +1,68 @@
+Public Class LogTests
+
+    <Fact>
+    Public Sub Log_ShowsOnStatusBarDoubleClick_SortsByColumnAndSaves()
+        LoadPlant()
+        Dim oForm As frmWitz = StartCommand(Nothing)
+        gFrmLog.Output("b second", FrmLog.ErrorStates.ES_Error)
+        gFrmLog.Output("a first", FrmLog.ErrorStates.ES_Warning)
+        Dim texts As New List(Of String)
+        WhenShown("FrmLog", Sub(f)
+                                Dim lst As ListView = CType(f, FrmLog).lstLog
+                                Run(f, "ColumnClick", lst, New ColumnClickEventArgs(5))
+                                texts.AddRange(lst.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text))
+                                CType(f, FrmLog).btnCancel.PerformClick()
+                            End Sub)
+        Run(oForm, "StatusStrip1_MouseDoubleClick", oForm.StatusStrip1, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+
+        Assert.Equal("a first", texts(0))
+        Assert.Equal("b second", texts(1))
+        Assert.StartsWith("Start Logging", texts(2))
+        Dim sFile As String = Path.GetTempFileName
+        Assert.True(gFrmLog.SaveToFile(sFile))
+        Assert.Contains(File.ReadAllLines(sFile), Function(l) l.Contains("Error: ") AndAlso l.EndsWith("b second"))
+        oForm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Output_DropsMessagesAboveTheLevelAndDebugMessagesOutsideTheDebugMode()
+        Dim oLog As New FrmLog
+        oLog.Output("shown", FrmLog.ErrorStates.ES_Logfile)
+        oLog.Output("too low", FrmLog.ErrorStates.ES_Debug)
+        oLog.DebugMode = "a-c"
+        oLog.Output("debug b", FrmLog.ErrorStates.ES_Error, "b")
+        oLog.Output("debug x", FrmLog.ErrorStates.ES_Error, "x")
+        oLog.ErrorLevel = "error"
+        oLog.Output("warning", FrmLog.ErrorStates.ES_Warning)
+
+        Dim texts = oLog.lstLog.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text).ToList
+        Assert.Equal({"shown", "debug b"}, texts.Skip(1))
+        Assert.Equal(1, oLog.ErrorMessages(FrmLog.ErrorStates.ES_Error))
+    End Sub
+
+    <Theory>
+    <InlineData("warn", FrmLog.ErrorStates.ES_Warning)>
+    <InlineData("WAR", FrmLog.ErrorStates.ES_Warning)>
+    <InlineData("logging", FrmLog.ErrorStates.ES_Logfile)>
+    <InlineData("32", FrmLog.ErrorStates.ES_Error)>
+    <InlineData("xx", FrmLog.ErrorStates.ES_Tracking)>
+    Public Sub ErrorLevelNumber_ReadsNamesFragmentsAndNumbers(ByVal sName As String, ByVal expected As FrmLog.ErrorStates)
+        Assert.Equal(expected, FrmLog.ErrorLevelNumber(sName))
+    End Sub
+
+    <Theory>
+    <InlineData("A-CX", "ABCX")>
+    <InlineData("d-a", "da")>
+    <InlineData("x-", "x")>
+    Public Sub ExpandDebugMode_ExpandsRanges(ByVal sIn As String, ByVal expected As String)
+        Assert.Equal(expected, FrmLog.expandDebugMode(sIn))
+    End Sub
+
+    <Fact>
+    Public Sub GetInteger_FallsBackToTheDefaultOutsideTheRange()
+        ConfigureHelper.StoreInteger("ObdazoTest", "Width", 120000)
+        Assert.Equal(300, ConfigureHelper.GetInteger("ObdazoTest", "Width", 300))
+        ConfigureHelper.StoreInteger("ObdazoTest", "Width", 450)
+        Assert.Equal(450, ConfigureHelper.GetInteger("ObdazoTest", "Width", 300))
+    End Sub
+End Class
