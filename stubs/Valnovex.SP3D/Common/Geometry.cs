@@ -55,7 +55,8 @@ namespace Valnovex.SP3D.Common.Middle
             return v;
         }
 
-        protected T Get<T>(string name) { return (T)data.First(d => d.Key == name).Value; }
+        /// <summary>A defining value; points and vectors come as copies.</summary>
+        protected T Get<T>(string name) { return (T)Copy(data.First(d => d.Key == name).Value); }
 
         public IList<KeyValuePair<string, object>> DefiningData { get { return data; } }
 

@@ -50,9 +50,10 @@ namespace Valnovex.SP3D.Route.Middle
 
     public class PipeStraightFeature : RouteFeature
     {
-        public PipeStraightFeature(string name, Position start, Position end) : base(name) { StartLocation = start; EndLocation = end; }
-        public Position StartLocation { get; private set; }
-        public Position EndLocation { get; private set; }
+        private readonly Position start, end;
+        public PipeStraightFeature(string name, Position start, Position end) : base(name) { this.start = start; this.end = end; }
+        public Position StartLocation { get { return new Position(start); } }
+        public Position EndLocation { get { return new Position(end); } }
     }
 }
 

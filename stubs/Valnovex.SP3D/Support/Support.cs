@@ -93,9 +93,11 @@ namespace Valnovex.SP3D.Support.Middle
             AddProperty("IJHgrPort", "Name", new PropertyValueString(name));
         }
 
-        public Position Origin { get; private set; }
-        public Vector XAxis { get; private set; }
-        public Vector ZAxis { get; private set; }
+        private Position origin;
+        private Vector xAxis, zAxis;
+        public Position Origin { get { return new Position(origin); } private set { origin = value; } }
+        public Vector XAxis { get { return new Vector(xAxis); } private set { xAxis = value; } }
+        public Vector ZAxis { get { return new Vector(zAxis); } private set { zAxis = value; } }
 
         public void Transform(Matrix4X4 matrix)
         {
@@ -190,9 +192,11 @@ namespace Valnovex.SP3D.Support.Middle
             AddProperty("IJHgr3rdParty", "ProgVersion", new PropertyValueString(""));
         }
 
-        public Position SupportPosition { get; private set; }
-        public Vector XAxis { get; private set; }
-        public Vector YAxis { get; private set; }
+        private Position position;
+        private Vector xAxis, yAxis;
+        public Position SupportPosition { get { return new Position(position); } private set { position = value; } }
+        public Vector XAxis { get { return new Vector(xAxis); } private set { xAxis = value; } }
+        public Vector YAxis { get { return new Vector(yAxis); } private set { yAxis = value; } }
         public Vector ZAxis { get { return XAxis.Cross(YAxis); } }
         public ReadOnlyCollection<BusinessObject> SupportingObjects { get { return supportingObjects.AsReadOnly(); } }
         public ISystem SystemParent { get; internal set; }
