@@ -129,7 +129,7 @@ Public Class SelectSystem
         Dim oSystemChidren As ReadOnlyCollection(Of ISystemChild)
         Dim mNode As TreeNode
         Dim oMyNode As TreeNode
-        Dim mSystems As IOrderedEnumerable(Of ISystemChild)
+        Dim mSystems As IEnumerable(Of ISystemChild)
 
         If oTopNode Is Nothing Then
             mNode = trvSystems.Nodes.Add(oFF.ToString)
@@ -181,7 +181,7 @@ Public Class SelectSystem
         Dim oSys As ISystem
         Dim mChildrenLoc As ReadOnlyCollection(Of ISystemChild)
         Dim bAlreadySet As Int32
-        Dim mChildren As IOrderedEnumerable(Of ISystemChild)
+        Dim mChildren As IEnumerable(Of ISystemChild)
         Try
             bAlreadySet = 0
             ' Only a lone marker child triggers loading, so a node is filled at most once.
