@@ -13,12 +13,14 @@ Public Class Obdazo
     Inherits BaseGraphicCommand
 
     Private WithEvents mForm As frmWitz
+    Private WithEvents mLog As FrmLog
     Private mPicking As Boolean = False
     Private mPickNode As TreeNode = Nothing
     Private mPickForExport As Boolean
 
     Protected Overrides Sub OnStart()
         gFrmLog = New FrmLog
+        mLog = gFrmLog
         gParameters = New frmParameter
         mForm = New frmWitz
         mForm.Show()
@@ -48,6 +50,12 @@ Public Class Obdazo
         mPicking = False
         mPickNode = Nothing
         mForm.Show()
+    End Sub
+
+    Private Sub mLog_VisibleChanged(sender As Object, e As EventArgs) Handles mLog.VisibleChanged
+        ' The log hides itself when it is closed; under Mono the form that showed it modally then
+        ' stays disabled.
+        If Not mLog.Visible AndAlso mForm IsNot Nothing Then mForm.Enabled = True
     End Sub
 
     Private Sub mForm_StopMe() Handles mForm.StopMe

@@ -18,7 +18,13 @@ Public Module Cad
     ''' </summary>
     Public ReadOnly Unhandled As New List(Of Exception)
 
+    ''' <summary>
+    ''' The configuration and files of each test go below this folder, emptied once per run.
+    ''' </summary>
+    Private ReadOnly TempRoot As String = Path.Combine(Path.GetTempPath(), "obdazo-tests")
+
     Sub New()
+        If Directory.Exists(TempRoot) Then Directory.Delete(TempRoot, True)
         Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
         AddHandler Application.ThreadException, Sub(s, e) Unhandled.Add(e.Exception)
     End Sub
@@ -38,7 +44,7 @@ Public Module Cad
         For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList
             oForm.Dispose()
         Next
-        Dim sConfig As String = Path.Combine(Path.GetTempPath(), "obdazo-test-" & Guid.NewGuid.ToString("N"))
+        Dim sConfig As String = Path.Combine(TempRoot, Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(sConfig)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", sConfig)
         Return sConfig

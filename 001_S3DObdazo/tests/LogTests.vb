@@ -15,6 +15,7 @@ Public Class LogTests
                             End Sub)
         Run(oForm, "StatusStrip1_MouseDoubleClick", oForm.StatusStrip1, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
 
+        Assert.True(oForm.Enabled)
         Assert.Equal("a first", texts(0))
         Assert.Equal("b second", texts(1))
         Assert.StartsWith("Start Logging", texts(2))

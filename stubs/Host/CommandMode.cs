@@ -38,7 +38,12 @@ namespace Valnovex.SP3D.StandIn.Host
             GraphicViewHiliter.Changed += () => dirty = true;
             ClientServiceProvider.GraphicViewMgr.ActiveView.Camera.Changed += () => dirty = true;
             ClientServiceProvider.TransactionMgr.Committed += name => { lastCommit = name; dirty = true; };
-            Application.Idle += (s, e) => { if (dirty) Redraw(); };
+            Application.Idle += (s, e) =>
+            {
+                // Under Mono a modal dialog that hides itself can leave this window disabled.
+                if (!Enabled && !Application.OpenForms.Cast<Form>().Any(f => f.Visible && f.Modal)) Enabled = true;
+                if (dirty) Redraw();
+            };
         }
 
         public void StartCommand()
@@ -72,10 +77,11 @@ namespace Valnovex.SP3D.StandIn.Host
             var root = MiddleServiceProvider.SiteMgr.ActiveSite.ActivePlant.PlantModel.RootSystem;
             if (root != null) model.Nodes.Add(NodeOf(root));
             foreach (var n in AllNodes(model.Nodes).Where(n => expanded.Contains(n.Tag) || n.Level < 2)) n.Expand();
-            model.EndUpdate();
-
             var selected = ClientServiceProvider.SelectSet.SelectedObjects;
             var hilited = GraphicViewHiliter.All.SelectMany(h => h.HilitedObjects).ToList();
+            foreach (var n in AllNodes(model.Nodes).Where(n => selected.Contains(n.Tag) || hilited.Contains(n.Tag))) n.EnsureVisible();
+            model.EndUpdate();
+
             var camera = ClientServiceProvider.GraphicViewMgr.ActiveView.Camera;
             state.Text = "Selected: " + string.Join(", ", selected.Select(o => o.ToString())) + "\n" +
                          "Highlighted: " + string.Join(", ", hilited.Select(o => o.ToString())) + "\n" +
