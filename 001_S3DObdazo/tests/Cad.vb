@@ -25,6 +25,9 @@ Public Module Cad
 
     Sub New()
         If Directory.Exists(TempRoot) Then Directory.Delete(TempRoot, True)
+        Directory.CreateDirectory(TempRoot)
+        ' The command writes its final log to TEMP, which Windows always names.
+        Environment.SetEnvironmentVariable("TEMP", TempRoot)
         Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
         AddHandler Application.ThreadException, Sub(s, e) Unhandled.Add(e.Exception)
     End Sub
@@ -48,6 +51,25 @@ Public Module Cad
         Directory.CreateDirectory(sConfig)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", sConfig)
         Return sConfig
+    End Function
+
+    ''' <summary>
+    ''' Makes the configured editor a script that copies the file it is shown to sViewed.
+    ''' </summary>
+    Public Sub UseCopyingEditor(ByVal sConfig As String, ByVal sViewed As String)
+        File.WriteAllText(Path.Combine(sConfig, "view.sh"), "#!/bin/sh" & vbLf & "cp ""$1"" """ & sViewed & """" & vbLf)
+        gParameters.Editor = "sh " & Path.Combine(sConfig, "view.sh")
+    End Sub
+
+    ''' <summary>
+    ''' The text of a file a program started by the command writes, once it is there.
+    ''' </summary>
+    Public Function WhenWritten(ByVal sFile As String) As String
+        For i As Integer = 1 To 50
+            If File.Exists(sFile) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Return File.ReadAllText(sFile)
     End Function
 
     Public Function ModelObject(ByVal sName As String) As BusinessObject

@@ -124,19 +124,14 @@ Public Class ExportTests
         oForm.FileNameCreation = frmWitz.FileNameCreationMode.UseName
         oForm.txtExportDir.Text = sConfig & "/"
         Dim sViewed As String = Path.Combine(sConfig, "viewed.txt")
-        File.WriteAllText(Path.Combine(sConfig, "view.sh"), "#!/bin/sh" & vbLf & "cp ""$1"" """ & sViewed & """" & vbLf)
-        gParameters.Editor = "sh " & Path.Combine(sConfig, "view.sh")
+        UseCopyingEditor(sConfig, sViewed)
 
         ImportMenuTests.Choose(oForm, oForm.trvExport.Nodes(0), "write", "trvExport", "menuChoiceExport")
         Assert.Equal("File written.", oForm.StatusStrip1.Items(0).Text)
         Assert.True(File.Exists(Path.Combine(sConfig, "S-101.fin")))
 
         ImportMenuTests.Choose(oForm, oForm.trvExport.Nodes(0), "viewfile", "trvExport", "menuChoiceExport")
-        For i As Integer = 1 To 50
-            If File.Exists(sViewed) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.Equal(File.ReadAllText(Path.Combine(sConfig, "S-101.fin")), File.ReadAllText(sViewed))
+        Assert.Equal(File.ReadAllText(Path.Combine(sConfig, "S-101.fin")), WhenWritten(sViewed))
         oForm.Close()
     End Sub
 End Class

@@ -19,15 +19,10 @@ Public Class ImportMenuTests
         Dim oForm As frmWitz = ImportTests.DropFiles(oCommand, "S-100.stk", "NoSupport.stk")
         Dim oFound As TreeNode = oForm.trvFINFiles.Nodes(0), oMissing As TreeNode = oForm.trvFINFiles.Nodes(1)
         Dim sViewed As String = Path.Combine(sConfig, "viewed.txt")
-        File.WriteAllText(Path.Combine(sConfig, "view.sh"), "#!/bin/sh" & vbLf & "cp ""$1"" """ & sViewed & """" & vbLf)
-        gParameters.Editor = "sh " & Path.Combine(sConfig, "view.sh")
+        UseCopyingEditor(sConfig, sViewed)
 
         Choose(oForm, oFound, "view", "trvFINFiles", "menuChoiceImport")
-        For i As Integer = 1 To 50
-            If File.Exists(sViewed) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.Equal(File.ReadAllText(Path.Combine(DataDir, "stk", "S-100.stk")), File.ReadAllText(sViewed))
+        Assert.Equal(File.ReadAllText(Path.Combine(DataDir, "stk", "S-100.stk")), WhenWritten(sViewed))
 
         Choose(oForm, oFound, "support", "trvFINFiles", "menuChoiceImport")
         Dim oSupport As BusinessObject = ModelObject("S-100")

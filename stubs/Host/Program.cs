@@ -11,8 +11,6 @@ namespace Valnovex.SP3D.StandIn.Host
         [STAThread]
         public static int Main(string[] args)
         {
-            if (Environment.GetEnvironmentVariable("STANDIN_TRACE") != null)
-                AppDomain.CurrentDomain.FirstChanceException += (s, e) => Console.Error.WriteLine("trace: " + e.Exception.GetType().Name + ": " + e.Exception.Message + "\n" + new System.Diagnostics.StackTrace(1, true).ToString().Split('\n')[0]);
             if (args.Length >= 3 && args[0] == "symbol")
             {
                 string[] values = new string[args.Length - 3];
@@ -21,6 +19,9 @@ namespace Valnovex.SP3D.StandIn.Host
             }
             if (args.Length >= 2 && args[0] == "command")
             {
+                // Windows always names a TEMP folder; the command writes its final log there.
+                if (Environment.GetEnvironmentVariable("TEMP") == null)
+                    Environment.SetEnvironmentVariable("TEMP", System.IO.Path.GetTempPath().TrimEnd('/'));
                 string[] names = new string[args.Length - 2];
                 Array.Copy(args, 2, names, 0, names.Length);
                 return CommandMode.RunInCadDomain(args[1], "S3DObdazo.Obdazo, S3DObdazo", names);
