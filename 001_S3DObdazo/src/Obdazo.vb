@@ -5,9 +5,9 @@ Imports Valnovex.SP3D.Support.Middle
 
 ''' <summary>
 ''' The Obdazo custom command. The CAD system creates it and starts it: it sets up the log and the
-''' parameters and shows frmWitz. When frmWitz asks for a designed support, the next designed
-''' support picked in the graphic view goes to the form, a right click returns without one, and
-''' the form is shown again. Exit on the form ends the command.
+''' parameters and shows frmWitz where it was last. When frmWitz asks for a designed support, the
+''' next designed support picked in the graphic view goes to the form, a right click returns
+''' without one, and the form is shown again. Exit on the form ends the command.
 ''' </summary>
 Public Class Obdazo
     Inherits BaseGraphicCommand
@@ -24,6 +24,7 @@ Public Class Obdazo
         gParameters = New frmParameter
         mForm = New frmWitz
         mForm.Show()
+        ConfigureHelper.GetForm(mForm)
     End Sub
 
     Private Sub mForm_SelectDesignedSupport(ByVal oNode As TreeNode, ByVal bExport As Boolean) Handles mForm.SelectDesignedSupport
@@ -67,6 +68,7 @@ Public Class Obdazo
     End Sub
 
     Protected Overrides Sub OnStop()
+        ConfigureHelper.StoreForm(mForm)
         gParameters.Save()
         gFrmLog.FinalSave()
     End Sub

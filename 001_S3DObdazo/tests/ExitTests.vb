@@ -6,6 +6,7 @@ Public Class ExitTests
         Dim oCommand As Obdazo = Nothing
         Dim oForm As frmWitz = StartCommand(oCommand)
         oForm.CommitIntervall = 7
+        oForm.SetBounds(120, 90, 700, 380)
 
         oForm.TabControl1.SelectedTab = oForm.Import
         oForm.btnExitImport.PerformClick()
@@ -13,6 +14,9 @@ Public Class ExitTests
         Assert.False(oCommand.IsRunning)
         Assert.False(oForm.Visible)
         Assert.Equal("7", ReadConfig(sConfig, "CommitIntervall"))
+        oForm = StartCommand(oCommand)
+        Assert.Equal(New Rectangle(120, 90, 700, 380), oForm.Bounds)
+        oForm.Close()
     End Sub
 
     <Fact>
