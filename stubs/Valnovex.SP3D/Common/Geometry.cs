@@ -155,17 +155,14 @@ namespace Valnovex.SP3D.Common.Middle
         public Line3d(Position start, Position end) : base("Start", start, "End", end) { }
         public Line3d(Position start, Vector direction, double length)
             : this(start, start.Offset(Scaled(direction, length))) { }
-        public Line3d(SP3DConnection connection, Position start, Position end) : this(start, end) { }
         internal static Vector Scaled(Vector v, double length) { var c = new Vector(v); c.Length = length; return c; }
         public override Position StartPoint { get { return Get<Position>("Start"); } }
         public override Position EndPoint { get { return Get<Position>("End"); } }
-        public double Length { get { return EndPoint.DistanceToPoint(StartPoint); } }
     }
 
     public class LineString3d : Curve3d
     {
         public LineString3d(IEnumerable<Position> points) : base("Points", points) { }
-        public LineString3d(SP3DConnection connection, IEnumerable<Position> points) : this(points) { }
     }
 
     /// <summary>Arc from start to end about a centre, turning positively about the normal.</summary>
@@ -209,7 +206,6 @@ namespace Valnovex.SP3D.Common.Middle
     public class Circle3d : Curve3d
     {
         public Circle3d(Position center, Vector normal, double radius) : base("Center", center, "Normal", normal, "Radius", radius) { }
-        public Circle3d(SP3DConnection connection, Position center, Vector normal, double radius) : this(center, normal, radius) { }
         public Position Center { get { return Get<Position>("Center"); } }
         public double Radius { get { return Get<double>("Radius"); } }
     }
@@ -245,7 +241,6 @@ namespace Valnovex.SP3D.Common.Middle
     {
         public ComplexString3d(IEnumerable<ICurve> curves) : base("Curves", curves) { }
         public ComplexString3d(ICurve curve, double tolerance) : base("Curves", new[] { curve }) { }
-        public ComplexString3d(SP3DConnection connection, IEnumerable<ICurve> curves) : this(curves) { }
         public ReadOnlyCollection<ICurve> Curves { get { return Get<List<object>>("Curves").Cast<ICurve>().ToList().AsReadOnly(); } }
     }
 
@@ -288,7 +283,6 @@ namespace Valnovex.SP3D.Common.Middle
     public class Projection3d : Surface3d
     {
         public Projection3d(ICurve curve, Vector direction, double length, bool capped) : base("Curve", curve, "Direction", direction, "Length", length, "Capped", capped) { }
-        public Projection3d(SP3DConnection connection, ICurve curve, Vector direction, double length, bool capped) : this(curve, direction, length, capped) { }
 
         /// <summary>The curve's points and the same points at the far end of the projection.</summary>
         public override IEnumerable<Position> Points

@@ -59,8 +59,6 @@ namespace Valnovex.SP3D.Common.Middle
             return r;
         }
 
-        public Vector Add(Vector v) { return new Vector(X + v.X, Y + v.Y, Z + v.Z); }
-        public Vector Subtract(Vector v) { return new Vector(X - v.X, Y - v.Y, Z - v.Z); }
 
         /// <summary>
         /// Angle from this vector to v, 0 to 2π, counted positively about refNormal.
@@ -96,7 +94,6 @@ namespace Valnovex.SP3D.Common.Middle
         }
 
         public double GetIndexValue(int index) { return m[index]; }
-        public void SetIndexValue(int index, double value) { m[index] = value; }
 
         public Position Origin
         {

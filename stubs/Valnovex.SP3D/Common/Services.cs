@@ -186,8 +186,6 @@ namespace Valnovex.SP3D.Common.Middle.Services
             { "m", 1 }, { "mm", 0.001 }, { "cm", 0.01 }, { "in", 0.0254 }, { "ft", 0.3048 },
         };
 
-        public static IEnumerable<string> DistanceUnitNames { get { return distanceUnits.Keys; } }
-
         public string FormatUnit(UnitType type, double value, UnitName unit)
         {
             switch (unit)
