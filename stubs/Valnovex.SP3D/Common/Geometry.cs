@@ -58,7 +58,6 @@ namespace Valnovex.SP3D.Common.Middle
         /// <summary>A defining value; points and vectors come as copies.</summary>
         protected T Get<T>(string name) { return (T)Copy(data.First(d => d.Key == name).Value); }
 
-        public IList<KeyValuePair<string, object>> DefiningData { get { return data; } }
 
         /// <summary>Every position reached through the defining data, nested geometry included.</summary>
         public virtual IEnumerable<Position> Points
@@ -206,8 +205,6 @@ namespace Valnovex.SP3D.Common.Middle
     public class Circle3d : Curve3d
     {
         public Circle3d(Position center, Vector normal, double radius) : base("Center", center, "Normal", normal, "Radius", radius) { }
-        public Position Center { get { return Get<Position>("Center"); } }
-        public double Radius { get { return Get<double>("Radius"); } }
     }
 
     public class EllipticalArc3d : Curve3d
@@ -241,7 +238,6 @@ namespace Valnovex.SP3D.Common.Middle
     {
         public ComplexString3d(IEnumerable<ICurve> curves) : base("Curves", curves) { }
         public ComplexString3d(ICurve curve, double tolerance) : base("Curves", new[] { curve }) { }
-        public ReadOnlyCollection<ICurve> Curves { get { return Get<List<object>>("Curves").Cast<ICurve>().ToList().AsReadOnly(); } }
     }
 
     public abstract class Surface3d : Geometry3d, ISurface

@@ -14,7 +14,6 @@ namespace Valnovex.SP3D.Common.Middle
         public Position(double x, double y, double z) { X = x; Y = y; Z = z; }
         public Position(Position other) : this(other.X, other.Y, other.Z) { }
 
-        public void Set(double x, double y, double z) { X = x; Y = y; Z = z; }
         public Position Offset(Vector v) { return new Position(X + v.X, Y + v.Y, Z + v.Z); }
         public Vector Subtract(Position p) { return new Vector(X - p.X, Y - p.Y, Z - p.Z); }
         public double DistanceToPoint(Position p) { return Subtract(p).Length; }
