@@ -89,6 +89,14 @@ Public Module Cad
     End Function
 
     ''' <summary>
+    ''' The whole text of the status label, which shows it cut to the width of the form.
+    ''' </summary>
+    Public Function StatusText(ByVal oForm As frmWitz) As String
+        Dim oLabel As ToolStripStatusLabelEllipse = oForm.StatusStrip1.Items(0)
+        Return GetType(ToolStripStatusLabelEllipse).GetField("mText", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(oLabel)
+    End Function
+
+    ''' <summary>
     ''' Calls a handler or method of obj that the test can't reach otherwise.
     ''' </summary>
     Public Function Run(ByVal obj As Object, ByVal sMethod As String, ByVal ParamArray args() As Object) As Object

@@ -74,7 +74,7 @@ Public Class ExportTests
 
         oForm.btnExport.PerformClick()
 
-        Assert.Equal("2 supports written.", oForm.StatusStrip1.Items(0).Text)
+        Assert.Equal("2 supports written.", StatusText(oForm))
         Dim sFile As String = Path.Combine(sConfig, "00000100-0000-0000-0000-000000000000.fin")
         Assert.Equal("File: " & sConfig & "\00000100-0000-0000-0000-000000000000.fin", oForm.trvExport.Nodes(0).Nodes(0).Text)
         Assert.False(oForm.trvExport.Nodes(0).Checked)
@@ -104,14 +104,14 @@ Public Class ExportTests
         Dim oForm As frmWitz = StartCommand(Nothing, "S-101")
         oForm.txtExportDir.Text = Path.Combine(sConfig, "missing")
         oForm.btnExport.PerformClick()
-        Assert.Equal("Directory does not exist: " & Path.Combine(sConfig, "missing") & "\", oForm.StatusStrip1.Items(0).Text)
+        Assert.Equal("Directory does not exist: " & Path.Combine(sConfig, "missing") & "\", StatusText(oForm))
 
         oForm.FileNameCreation = frmWitz.FileNameCreationMode.UseName
         Directory.CreateDirectory(Path.Combine(sConfig, "S-101.fin"))
         oForm.txtExportDir.Text = sConfig
         oForm.btnExport.PerformClick()
 
-        Assert.Equal("1 Supports in error", oForm.StatusStrip1.Items(0).Text)
+        Assert.Equal("1 Supports in error", StatusText(oForm))
         Assert.Equal(Color.Red, oForm.trvExport.Nodes(0).Nodes(0).ForeColor)
         Assert.True(oForm.trvExport.Nodes(0).Checked)
         oForm.Close()
@@ -127,7 +127,7 @@ Public Class ExportTests
         UseCopyingEditor(sConfig, sViewed)
 
         ImportMenuTests.Choose(oForm, oForm.trvExport.Nodes(0), "write", "trvExport", "menuChoiceExport")
-        Assert.Equal("File written.", oForm.StatusStrip1.Items(0).Text)
+        Assert.Equal("File written.", StatusText(oForm))
         Assert.True(File.Exists(Path.Combine(sConfig, "S-101.fin")))
 
         ImportMenuTests.Choose(oForm, oForm.trvExport.Nodes(0), "viewfile", "trvExport", "menuChoiceExport")
@@ -153,7 +153,7 @@ Public Class TestTabTests
         Dim oForm As frmWitz = StartCommand(Nothing)
         Dim ids() As String = CreateSupports(oForm, "Pipe P-100")
 
-        Assert.Equal("4 Supports placed.", oForm.StatusStrip1.Items(0).Text)
+        Assert.Equal("4 Supports placed.", StatusText(oForm))
         Dim oSystem As ISystem = ModelObject("Test Supports")
         Dim supports = oSystem.SystemChildren.Cast(Of DesignSupport).ToList
         Assert.Equal(ids, supports.Select(Function(s) s.ObjectID))
