@@ -21,7 +21,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols.Tests
         {
             ModelFile.Load(Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "sample-plant.xml"));
             Part = new CatalogBaseHelper().GetPart(partName);
-            Component = new SupportComponent(Part, null, new Position(0, 0, 0), null);
+            Component = new SupportComponent(Part, new Position(0, 0, 0), null);
             foreach (var (name, value) in occurrenceValues)
             {
                 var p = Component.GetAllProperties().First(v => v.PropertyInfo.Name == name);

@@ -21,7 +21,7 @@ namespace Valnovex.SP3D.StandIn.Host
         {
             ModelFile.Load(dataFile);
             Part part = new CatalogBaseHelper().GetPart(partName);
-            var component = new SupportComponent(part, null, new Position(0, 0, 0), null);
+            var component = new SupportComponent(part, new Position(0, 0, 0), null);
             foreach (var assignment in occurrenceValues)
             {
                 int eq = assignment.IndexOf('=');
@@ -65,9 +65,7 @@ namespace Valnovex.SP3D.StandIn.Host
 
         private static object Create(string className)
         {
-            var type = AppDomain.CurrentDomain.GetAssemblies().Select(a => a.GetType(className)).FirstOrDefault(t => t != null)
-                ?? typeof(Valnovex.SP3D.Content.Support.Symbols.SmartPartComponentDefinition).Assembly.GetType(className, true);
-            return Activator.CreateInstance(type);
+            return Activator.CreateInstance(typeof(Valnovex.SP3D.Content.Support.Symbols.SmartPartComponentDefinition).Assembly.GetType(className, true));
         }
 
         public static string Describe(object output)

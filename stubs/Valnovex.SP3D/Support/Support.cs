@@ -112,10 +112,9 @@ namespace Valnovex.SP3D.Support.Middle
     {
         private List<Port> ports;
 
-        public SupportComponent(Part part, DesignSupport support, Position position, Position secondPosition) : base(part.Name)
+        public SupportComponent(Part part, Position position, Position secondPosition) : base(part.Name)
         {
             Part = part;
-            Support = support;
             CopyPropertiesFrom(part.OccurrenceTemplate);
             if (!SupportsInterface("IJHgr3rdParty"))
             {
@@ -136,7 +135,6 @@ namespace Valnovex.SP3D.Support.Middle
         }
 
         public Part Part { get; private set; }
-        public DesignSupport Support { get; private set; }
         public double? Weight { get; private set; }
         public Position CenterOfGravity { get; private set; }
 
@@ -212,7 +210,7 @@ namespace Valnovex.SP3D.Support.Middle
 
         public SupportComponent AddSupportComponent(Part part, Position position, Position secondPosition)
         {
-            var c = new SupportComponent(part, this, position, secondPosition);
+            var c = new SupportComponent(part, position, secondPosition);
             Relate("AssemblyHierarchy", "IsChildOf", c);
             MiddleServiceProvider.SiteMgr.ActiveSite.ActivePlant.PlantModel.Add(c);
             return c;
