@@ -20,7 +20,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 partInfo = (Part)supportOrComponent.GetRelationship("madeFrom", "part").TargetObjects[0];
                 var figureNumber = ((PropertyValueString)((BusinessObject)partInfo).GetPropertyValue("IJUAhsFigureNumber", "FigureNumber")).PropValue;
                 // A missing value throws here, and the catch turns any failure into an empty
-                // description.
+                // description and a to-do error.
                 var rodDiameter = (double)((PropertyValueDouble)supportOrComponent.GetPropertyValue("IJUAhsRodDiameter", "RodDiameter")).PropValue.Value;
                 var size = Convert.ToInt32(((PropertyValueString)((BusinessObject)partInfo).GetPropertyValue("IJUAhsSize", "Size")).PropValue);
                 var totalTravel = (double)((PropertyValueDouble)supportOrComponent.GetPropertyValue("IJUAhsTotalTravel", "TotalTravel")).PropValue.Value;
@@ -33,7 +33,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             }
             catch
             {
-                ToDoListMessage m = new ToDoListMessage(ToDoMessageTypes.ToDoMessageError, SmartPartLocalizer.GetString(407, "Error in BOMDescription of ConstantBOM.cs"));
+                ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.ToDoMessageError, SmartPartLocalizer.GetString(407, "Error in BOMDescription of ConstantBOM.cs"));
                 return "";
             }
             return BOMDescription;

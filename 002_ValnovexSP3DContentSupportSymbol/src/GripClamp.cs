@@ -205,13 +205,11 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             }
             catch
             {
-                Valnovex.SP3D.Common.Middle.Services.ToDoListMessage hgrSupportOperationToDoMessage =
+                ToDoListMessage =
                     new Valnovex.SP3D.Common.Middle.Services.ToDoListMessage(ToDoMessageTypes.ToDoMessageWarning,
                     SmartPartLocalizer.GetString(407,
                     "Error in BOMDescription of ZZFBOM.cs"));
                     
-                // The warning message is created but not assigned anywhere. The caller only
-                // receives an empty description.
                 return "";
             }
             return strBOMDesc;

@@ -28,15 +28,19 @@ namespace Valnovex.SP3D.Content.Support.Symbols.Tests
             Assert.Null(bom.ToDoListMessage);
         }
 
-        [Fact]
-        public void MissingProperty_GivesTheWarningAndAnEmptyDesignation()
+        [Theory]
+        // ZZF-1 has a figure number, size and length but no finish, ULGV, rod diameter or travel;
+        // LAW-1 has no size.
+        [InlineData(typeof(ZRMBOM), "ZZF-1", ToDoMessageTypes.ToDoMessageWarning, "Error in BOMDescription of ZRMBOM.cs.")]
+        [InlineData(typeof(ConstantBOM), "ZZF-1", ToDoMessageTypes.ToDoMessageError, "Error in BOMDescription of ConstantBOM.cs")]
+        [InlineData(typeof(ZZFBOM), "LAW-1", ToDoMessageTypes.ToDoMessageWarning, "Error in BOMDescription of ZZFBOM.cs")]
+        public void MissingProperty_GivesTheMessageAndAnEmptyDesignation(System.Type bomClass, string part, ToDoMessageTypes type, string text)
         {
-            // ZZF-1 has a figure number and a length but no finish or ULGV for ZRMBOM to read.
-            var bom = new ZRMBOM();
+            var bom = (HangerComponentSymbolDefinition)System.Activator.CreateInstance(bomClass);
 
-            Assert.Equal("", Describe("ZZF-1", bom));
-            Assert.Equal(ToDoMessageTypes.ToDoMessageWarning, bom.ToDoListMessage.Type);
-            Assert.Equal("Error in BOMDescription of ZRMBOM.cs.", bom.ToDoListMessage.Text);
+            Assert.Equal("", Describe(part, bom));
+            Assert.Equal(type, bom.ToDoListMessage.Type);
+            Assert.Equal(text, bom.ToDoListMessage.Text);
         }
 
         [Fact]

@@ -24,9 +24,24 @@ namespace Valnovex.SP3D.Content.Support.Symbols.Tests
             Assert.Null(symbol.ToDoListMessage);
             AssertAt(Placed.Port(outputs, "Hole").Origin, 0, 0, 0.2 - 0.03);
             Assert.Equal(11, outputs.Count);
+            // The top plate stands on the pipe and reaches Height1.
+            Assert.Equal(0.2, ((Geometry3d)outputs["GripClampTopPlate"]).Points.Max(p => p.Z), 6);
             ((ICustomWeightCG)symbol).EvaluateWeightCG(placed.Component);
             Assert.Equal(1.5, placed.Component.Weight);
             AssertAt(placed.Component.CenterOfGravity, 0, 0, 0.1);
+        }
+
+        [Fact]
+        public void GripClamp_BottomPlateWiderThanThePipe_GivesItsError()
+        {
+            var placed = new Placed("GripClamp-100");
+            placed.Part.SetPropertyValue(0.25, "IJUAhsWidth2", "Width2");
+            var symbol = new GripClamp();
+            var outputs = placed.Run(symbol);
+
+            Assert.Equal(ToDoMessageTypes.ToDoMessageError, symbol.ToDoListMessage.Type);
+            Assert.Equal("Error in LoadGripclampData", symbol.ToDoListMessage.Text);
+            Assert.False(outputs.ContainsKey("GripClampBotPlateProj1"));
         }
 
         [Fact]
@@ -38,6 +53,24 @@ namespace Valnovex.SP3D.Content.Support.Symbols.Tests
             var hole = Placed.Port(outputs, "Hole1");
             AssertAt(hole.Origin, 0.05, 0.02, 0.005);
             Assert.Equal(-1, hole.ZAxis.Z, 6);
+        }
+
+        [Fact]
+        public void Plate_WithRoundedCorners_KeepsItsArcsInThePlate()
+        {
+            var placed = new Placed("Plate-OneHole");
+            foreach (var c in new[] { "TL", "TR", "BL", "BR" })
+            {
+                placed.Part.SetPropertyValue(7.0, "IJUAhs" + c + "Corner", c + "CornerType");
+                placed.Part.AddProperty("IJUAhs" + c + "Corner", c + "CornerRadius", new PropertyValueDouble(0.02));
+            }
+            var points = ((Geometry3d)placed.Run(new OneStdOneHole())["Plate"]).Points.ToList();
+
+            // Width1 0.2, Length1 0.1 and Thickness1 0.01.
+            Assert.Equal(0, points.Min(p => p.Z), 9);
+            Assert.Equal(0.01, points.Max(p => p.Z), 9);
+            Assert.Equal(0.2, points.Max(p => p.X), 9);
+            Assert.Equal(0.1, points.Max(p => p.Y), 9);
         }
 
         [Fact]

@@ -117,7 +117,11 @@ namespace Valnovex.SP3D.Common.Middle
             get { var p = Points.ToList(); return new Position(p.Average(q => q.X), p.Average(q => q.Y), p.Average(q => q.Z)); }
         }
 
-        /// <summary>Intersection of two straight lines; no other curves are intersected here.</summary>
+        /// <summary>
+        /// Crossing point of two straight lines, each bounded by its end points; lines that miss
+        /// each other, or have a coordinate that is not a number, give none. No other curves are
+        /// intersected here.
+        /// </summary>
         public void Intersect(ICurve other, out Collection<Position> points, out Collection<Position> otherPoints, out GeometryIntersectionType type)
         {
             points = new Collection<Position>();
@@ -129,8 +133,9 @@ namespace Valnovex.SP3D.Common.Middle
             Vector d1 = a.EndPoint.Subtract(a.StartPoint), d2 = b.EndPoint.Subtract(b.StartPoint), r = a.StartPoint.Subtract(b.StartPoint);
             double aa = d1.Dot(d1), bb = d1.Dot(d2), cc = d2.Dot(d2), dd = d1.Dot(r), ee = d2.Dot(r);
             double den = aa * cc - bb * bb;
-            if (Math.Abs(den) < 1e-12) return;
+            if (!(Math.Abs(den) >= 1e-12)) return;
             double s = (bb * ee - cc * dd) / den, t = (aa * ee - bb * dd) / den;
+            if (!(s >= -1e-9 && s <= 1 + 1e-9 && t >= -1e-9 && t <= 1 + 1e-9)) return;
             Position p1 = a.StartPoint.Offset(new Vector(d1.X * s, d1.Y * s, d1.Z * s));
             Position p2 = b.StartPoint.Offset(new Vector(d2.X * t, d2.Y * t, d2.Z * t));
             if (p1.DistanceToPoint(p2) > 1e-6) return;
@@ -205,6 +210,22 @@ namespace Valnovex.SP3D.Common.Middle
     public class Circle3d : Curve3d
     {
         public Circle3d(Position center, Vector normal, double radius) : base("Center", center, "Normal", normal, "Radius", radius) { }
+
+        /// <summary>The centre and the circle's points on two perpendicular diameters.</summary>
+        public override IEnumerable<Position> Points
+        {
+            get
+            {
+                Vector n = Get<Vector>("Normal"), u = n.GetOrthogonalVector(), v = n.Cross(u);
+                u.Length = v.Length = Get<double>("Radius");
+                return AxisEnds(Get<Position>("Center"), u, v);
+            }
+        }
+
+        internal static IEnumerable<Position> AxisEnds(Position c, Vector u, Vector v)
+        {
+            return new[] { c, c.Offset(u), c.Offset(v), c.Offset(new Vector(-u.X, -u.Y, -u.Z)), c.Offset(new Vector(-v.X, -v.Y, -v.Z)) };
+        }
     }
 
     public class EllipticalArc3d : Curve3d
@@ -350,20 +371,32 @@ namespace Valnovex.SP3D.Common.Middle
     {
         public Ellipse3d(Position center, Vector normal, Vector majorAxis, double minorMajorRatio)
             : base("Center", center, "Normal", normal, "MajorAxis", majorAxis, "Ratio", minorMajorRatio) { }
+
+        /// <summary>The centre and the ends of both axes.</summary>
+        public override IEnumerable<Position> Points
+        {
+            get
+            {
+                Vector major = Get<Vector>("MajorAxis"), minor = Get<Vector>("Normal").Cross(major);
+                minor.Length = major.Length * Get<double>("Ratio");
+                return Circle3d.AxisEnds(Get<Position>("Center"), major, minor);
+            }
+        }
     }
 }
 
 namespace Valnovex.SP3D.Common.Middle.Services
 {
     /// <summary>
-    /// Builds simple shapes at ActivePosition. SetOrientation gives the primary direction (the
-    /// extrusion or normal) and the secondary direction (where widths and arcs start).
+    /// Builds simple shapes at ActivePosition. SetOrientation gives the primary direction (along
+    /// which boxes and cylinders stand and arcs start) and the secondary direction (towards which
+    /// arcs sweep); the third direction is primary x secondary. Fresh, they are X and Y.
     /// SetActiveMatrix places later shapes with a whole transform instead.
     /// </summary>
     public class SymbolGeometryHelper
     {
-        private Vector primary = new Vector(0, 0, 1);
-        private Vector secondary = new Vector(1, 0, 0);
+        private Vector primary = new Vector(1, 0, 0);
+        private Vector secondary = new Vector(0, 1, 0);
         private Matrix4X4 active;
 
         public Position ActivePosition { get; set; }
@@ -378,30 +411,36 @@ namespace Valnovex.SP3D.Common.Middle.Services
         public void SetActiveMatrix(Matrix4X4 matrix) { active = new Matrix4X4(matrix); }
 
         private Vector Third { get { var t = primary.Cross(secondary); t.Length = 1; return t; } }
-        private Position At(double s, double t, double p)
+        private Vector Along(double p, double s, double t)
         {
-            return ActivePosition.Offset(new Vector(secondary.X * s + Third.X * t + primary.X * p,
-                                                    secondary.Y * s + Third.Y * t + primary.Y * p,
-                                                    secondary.Z * s + Third.Z * t + primary.Z * p));
+            Vector n = Third;
+            return new Vector(primary.X * p + secondary.X * s + n.X * t,
+                              primary.Y * p + secondary.Y * s + n.Y * t,
+                              primary.Z * p + secondary.Z * s + n.Z * t);
         }
+        private Position At(double p, double s, double t) { return ActivePosition.Offset(Along(p, s, t)); }
         private T Placed<T>(T g) where T : Geometry3d { if (active != null) g.Transform(active); return g; }
 
-        /// <summary>Box centred on ActivePosition across, standing on it along the primary direction.</summary>
-        public Projection3d CreateBox(SP3DConnection connection, double width, double length, double height)
+        /// <summary>
+        /// Box standing on ActivePosition: length along the primary direction, width along the
+        /// secondary and height along the third, both centred on it.
+        /// </summary>
+        public Projection3d CreateBox(SP3DConnection connection, double length, double width, double height)
         {
-            return CreateBox(connection, width, length, height, 5);
+            return CreateBox(connection, length, width, height, 5);
         }
 
         /// <summary>
-        /// Box whose cross section touches ActivePosition at a cardinal point: 1 to 3 along the low
-        /// length edge, 4 to 6 across the middle, 7 to 9 along the high edge, each from low to high
-        /// width; 5 is the centre.
+        /// Box standing on ActivePosition along the primary direction, its cross section (width
+        /// along the secondary, height along the third direction) touching ActivePosition at a
+        /// cardinal point: 9 is the corner from which the section runs up both directions, 5 the
+        /// centre, 1 the opposite corner; the rest lie between, by width then by height.
         /// </summary>
-        public Projection3d CreateBox(SP3DConnection connection, double width, double length, double height, int cardinalPoint)
+        public Projection3d CreateBox(SP3DConnection connection, double length, double width, double height, int cardinalPoint)
         {
-            double s0 = -((cardinalPoint - 1) % 3) * width / 2, t0 = -((cardinalPoint - 1) / 3) * length / 2;
-            var outline = new LineString3d(new[] { At(s0, t0, 0), At(s0 + width, t0, 0), At(s0 + width, t0 + length, 0), At(s0, t0 + length, 0), At(s0, t0, 0) });
-            return Placed(new Projection3d(outline, new Vector(primary), height, true));
+            double s0 = ((cardinalPoint - 1) % 3 - 2) * width / 2, t0 = ((cardinalPoint - 1) / 3 - 2) * height / 2;
+            var outline = new LineString3d(new[] { At(0, s0, t0), At(0, s0 + width, t0), At(0, s0 + width, t0 + height), At(0, s0, t0 + height), At(0, s0, t0) });
+            return Placed(new Projection3d(outline, new Vector(primary), length, true));
         }
 
         public Projection3d CreateCylinder(SP3DConnection connection, double radius, double height)
@@ -411,19 +450,24 @@ namespace Valnovex.SP3D.Common.Middle.Services
 
         public Cone3d CreateCone(SP3DConnection connection, double baseRadius, double topRadius, double height)
         {
-            return Placed(new Cone3d(new Position(ActivePosition), At(0, 0, height), baseRadius, topRadius));
+            return Placed(new Cone3d(new Position(ActivePosition), At(height, 0, 0), baseRadius, topRadius));
         }
 
-        /// <summary>Arc about ActivePosition starting on the secondary direction, sweeping about the primary one.</summary>
+        /// <summary>
+        /// Arc about ActivePosition in the plane of the two directions: it starts on the primary
+        /// direction and sweeps towards the secondary one (away from it for a negative angle).
+        /// </summary>
         public Arc3d CreateArc(SP3DConnection connection, double radius, double sweepAngle)
         {
-            return Placed(new Arc3d(new Position(ActivePosition), new Vector(primary), At(radius, 0, 0),
+            Vector normal = sweepAngle < 0 ? Along(0, 0, -1) : Third;
+            return Placed(new Arc3d(new Position(ActivePosition), normal, At(radius, 0, 0),
                                     At(radius * Math.Cos(sweepAngle), radius * Math.Sin(sweepAngle), 0)));
         }
 
+        /// <summary>Ellipse about ActivePosition in the plane of the two directions, its major radius along the secondary one.</summary>
         public Curve3d CreateEllipse(SP3DConnection connection, double majorRadius, double minorRadius, double sweepAngle)
         {
-            return Placed(new Ellipse3d(new Position(ActivePosition), new Vector(primary), At(majorRadius, 0, 0).Subtract(ActivePosition), minorRadius / majorRadius));
+            return Placed(new Ellipse3d(new Position(ActivePosition), Third, Along(0, majorRadius, 0), minorRadius / majorRadius));
         }
 
         public Curve3d CreateLineString(SP3DConnection connection, IEnumerable<Position> points, bool closed)
