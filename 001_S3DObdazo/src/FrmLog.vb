@@ -1194,7 +1194,7 @@ Public Class FrmLog
         If (mLogWhere And Media.Form) <> 0 Then
             Dim sLines() As String
             If Len(oEntry.sText) = 0 Then
-                ReDim sLines(0)
+                sLines = {""}
             Else
                 'Add Line Breaks for the Sheet
                 sLines = Split(oEntry.sText, vbCrLf)
@@ -1556,7 +1556,8 @@ Public Class FrmLog
                 Implements System.Collections.IComparer.Compare
             Dim iret As Int32
 
-            If col = -1 Then
+            ' Continuation rows carry no Entry; with them the date column sorts by its text.
+            If col = -1 AndAlso CType(x, ListViewItem).Tag IsNot Nothing AndAlso CType(y, ListViewItem).Tag IsNot Nothing Then
                 Dim oa As Entry = CType(CType(x, ListViewItem).Tag, Entry)
                 Dim ob As Entry = CType(CType(y, ListViewItem).Tag, Entry)
                 ' CInt(True) is -1. An earlier x gives -1 and anything else gives 0, which becomes
@@ -1564,8 +1565,8 @@ Public Class FrmLog
                 iret = CInt(DateTime.Compare(oa.oTime, ob.oTime) < 0)
                 If iret = 0 Then iret = 1
             Else
-                iret = String.Compare(CType(x, ListViewItem).SubItems(col).Text,
-                                   CType(y, ListViewItem).SubItems(col).Text)
+                iret = String.Compare(CType(x, ListViewItem).SubItems(Math.Max(col, 0)).Text,
+                                   CType(y, ListViewItem).SubItems(Math.Max(col, 0)).Text)
             End If
             If Not ascending Then iret = -iret
             Return iret

@@ -71,8 +71,9 @@ Public Class frmParameter
         End Function
 
         ''' <summary>
-        ''' True when sText is a valid value; sNewVal then holds it as FormatValue writes it, and
-        ''' dNewVal the number of a numeric value. Otherwise sNewVal says what is wrong.
+        ''' True when sText is a valid value and the parameter's object takes it (it is applied
+        ''' then); sNewVal then holds it as FormatValue writes it, and dNewVal the number of a
+        ''' numeric value. Otherwise sNewVal says what is wrong, e.g. a number out of a control's range.
         ''' </summary>
         Public Function TestValue(ByVal sText As String, ByRef sNewVal As String, ByRef dNewVal As Double) As Boolean
             Try
@@ -85,11 +86,12 @@ Public Class frmParameter
                     sNewVal = "File not found: " & sText
                     Return False
                 End If
+                Value = oValue
                 If IsNumeric(oValue) Then dNewVal = CDbl(oValue)
                 sNewVal = FormatValue(oValue)
                 Return True
             Catch ex As Exception
-                sNewVal = ex.Message
+                sNewVal = If(TypeOf ex Is TargetInvocationException, ex.InnerException, ex).Message
                 Return False
             End Try
         End Function
@@ -104,12 +106,7 @@ Public Class frmParameter
             If tExact Is GetType(String) Then Return sText
             If sText.Length = 0 AndAlso (Not tExact.IsValueType OrElse tExact IsNot Type) Then Return Nothing
             If tExact Is GetType(System.Text.StringBuilder) Then Return New System.Text.StringBuilder(sText)
-            If GetType(BusinessObject).IsAssignableFrom(tExact) Then
-                Dim sMsg As String = ""
-                Dim oBo As BusinessObject = ScParameter.GetObjectByGuid(sText, sMsg)
-                If oBo Is Nothing Then Throw New FormatException(sMsg)
-                Return oBo
-            End If
+            If GetType(BusinessObject).IsAssignableFrom(tExact) Then Return ScParameter.GetObjectByGuid(sText, "")
             If tExact Is GetType(Color) Then
                 Dim oColor As Color = Color.FromName(sText)
                 If oColor.IsKnownColor Then Return oColor
@@ -196,7 +193,7 @@ Public Class frmParameter
     ''' </summary>
     Public Class ScParameter
         ''' <summary>
-        ''' The model object with this object id, braces optional; Nothing when there is none,
+        ''' The model object with this object id, braces optional; when there is none it throws,
         ''' with sMsg saying so.
         ''' </summary>
         Public Shared Function GetObjectByGuid(ByVal sObid As String, ByRef sMsg As String) As BusinessObject
@@ -206,7 +203,7 @@ Public Class frmParameter
                 Return MiddleServiceProvider.SiteMgr.ActiveSite.ActivePlant.PlantModel.GetObjectByID(sId)
             Catch ex As Exception
                 sMsg = "Object " & sObid & " not found in model."
-                Return Nothing
+                Throw New ArgumentException(sMsg, ex)
             End Try
         End Function
     End Class
@@ -467,7 +464,6 @@ Public Class frmParameter
             Case -1
                 MessageBox.Show(sMsg, oP.Name)
             Case 1
-                oP.Value = oP.Parse(sNewValue)
                 oP.oLVItem.SubItems(1).Text = oP.FormatValue(oP.Value)
                 Save()
         End Select

@@ -185,9 +185,6 @@ Public Class frmWitz
                 ToolStripStatusLabel1.Text = "Select a directory first!"
                 Return
             End If
-            ' WriteFinFile and CreateFinFileName join directory and name by plain concatenation,
-            ' so the separator is added here.
-            If Not txtExportDir.Text.EndsWith("\") Then txtExportDir.Text = txtExportDir.Text & "\"
             If Not Directory.Exists(txtExportDir.Text) Then
                 ToolStripStatusLabel1.Text = "Directory does not exist: " & txtExportDir.Text
                 Return
@@ -237,7 +234,7 @@ Public Class frmWitz
             Case Else
                 sFileName = ModWitz.ObidString(oBo)
         End Select
-        Dim sFullName As String = sDir & sFileName & ".fin"
+        Dim sFullName As String = Path.Combine(sDir, sFileName & ".fin")
         Return sFullName
 
     End Function
@@ -255,7 +252,7 @@ Public Class frmWitz
                 Case Else
                     sFileName = ModWitz.ObidString(oBo)
             End Select
-            Dim sFullName As String = sDir & sFileName & ".fin"
+            Dim sFullName As String = Path.Combine(sDir, sFileName & ".fin")
             ' Old result lines are dropped so the node shows only the outcome of this run.
             oNode.Nodes.Clear()
             Dim sError As String = ""
@@ -1102,8 +1099,8 @@ Public Class frmWitz
                 frmSelSystem = New SelectSystem
                 gParameters.AddProperty("PathToSystem", frmSelSystem, "The system, where to check for DesignSupports", "SupportSystem")
             End If
-            ' The dialog result is not checked; only a Nothing SystemObject stops here.
-            frmSelSystem.ShowDialog()
+            ' Cancel, like a missing system, places nothing.
+            If frmSelSystem.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return
             Dim oSystem As BusinessObject = frmSelSystem.SystemObject
             If oSystem Is Nothing Then Return
 

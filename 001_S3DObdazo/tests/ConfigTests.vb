@@ -59,8 +59,11 @@ Public Class ConfigTests
         Dim messages As New List(Of String)
         EditParameter(oForm, "CommitIntervall", "many", messages)
         EditParameter(oForm, "StartImportDirectory", Path.Combine(sConfig, "missing"), messages)
+        EditParameter(oForm, "CommitIntervall", "250", messages)
 
-        Assert.Equal({"'many' is not a whole number.", "Directory not found: " & Path.Combine(sConfig, "missing")}, messages)
+        Assert.Equal({"'many' is not a whole number.", "Directory not found: " & Path.Combine(sConfig, "missing")}, messages.Take(2))
+        ' The counter's control takes 0 to 100.
+        Assert.Contains("Maximum", messages(2))
         Assert.Equal(20, oForm.CommitIntervall)
         Assert.Equal("", gParameters.StartImportDirectory)
         oForm.Close()

@@ -76,7 +76,7 @@ Public Class ExportTests
 
         Assert.Equal("2 supports written.", StatusText(oForm))
         Dim sFile As String = Path.Combine(sConfig, "00000100-0000-0000-0000-000000000000.fin")
-        Assert.Equal("File: " & sConfig & "\00000100-0000-0000-0000-000000000000.fin", oForm.trvExport.Nodes(0).Nodes(0).Text)
+        Assert.Equal("File: " & sFile, oForm.trvExport.Nodes(0).Nodes(0).Text)
         Assert.False(oForm.trvExport.Nodes(0).Checked)
         Dim lines = File.ReadAllLines(sFile)
         Assert.Contains("SUPPORTOBID 00000100-0000-0000-0000-000000000000", lines)
@@ -104,7 +104,7 @@ Public Class ExportTests
         Dim oForm As frmWitz = StartCommand(Nothing, "S-101")
         oForm.txtExportDir.Text = Path.Combine(sConfig, "missing")
         oForm.btnExport.PerformClick()
-        Assert.Equal("Directory does not exist: " & Path.Combine(sConfig, "missing") & "\", StatusText(oForm))
+        Assert.Equal("Directory does not exist: " & Path.Combine(sConfig, "missing"), StatusText(oForm))
 
         oForm.FileNameCreation = frmWitz.FileNameCreationMode.UseName
         Directory.CreateDirectory(Path.Combine(sConfig, "S-101.fin"))
@@ -122,7 +122,7 @@ Public Class ExportTests
         Dim sConfig As String = LoadPlant()
         Dim oForm As frmWitz = StartCommand(Nothing, "S-101")
         oForm.FileNameCreation = frmWitz.FileNameCreationMode.UseName
-        oForm.txtExportDir.Text = sConfig & "/"
+        oForm.txtExportDir.Text = sConfig
         Dim sViewed As String = Path.Combine(sConfig, "viewed.txt")
         UseCopyingEditor(sConfig, sViewed)
 
@@ -168,6 +168,19 @@ Public Class TestTabTests
         oForm.TabControl1.SelectedTab = oForm.TabTest
         oForm.btnTestClear.PerformClick()
         Assert.Equal("", gParameters.TestSupports)
+        oForm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CreateSupports_CancelledSystemChoice_PlacesNothing()
+        LoadPlant()
+        Dim oForm As frmWitz = StartCommand(Nothing)
+        Dim ids() As String = CreateSupports(oForm, "Pipe P-100")
+        ExportTests.ChooseSystem(Nothing)
+        oForm.btnCreateSupports.PerformClick()
+
+        Assert.Equal(ids, gParameters.TestSupports.Split(","c))
+        Assert.Equal(4, CType(ModelObject("Test Supports"), ISystem).SystemChildren.Count)
         oForm.Close()
     End Sub
 

@@ -26,6 +26,20 @@ Public Class LogTests
     End Sub
 
     <Fact>
+    Public Sub Log_WithAnEmptyAndALongMessage_SortsByEveryColumn()
+        Dim oLog As New FrmLog
+        oLog.Output("", FrmLog.ErrorStates.ES_Error)
+        oLog.Output(New String("x"c, 600), FrmLog.ErrorStates.ES_Error)
+        For iCol As Integer = 0 To 5
+            Run(oLog, "ColumnClick", oLog.lstLog, New ColumnClickEventArgs(iCol))
+        Next
+
+        ' The long message takes rows of 259, 259 and 82 characters.
+        Assert.Equal(5, oLog.lstLog.Items.Count)
+        Assert.All(oLog.lstLog.Items.Cast(Of ListViewItem), Sub(i) Assert.Equal(6, i.SubItems.Count))
+    End Sub
+
+    <Fact>
     Public Sub Output_DropsMessagesAboveTheLevelAndDebugMessagesOutsideTheDebugMode()
         Dim oLog As New FrmLog
         oLog.Output("shown", FrmLog.ErrorStates.ES_Logfile)

@@ -53,6 +53,7 @@ namespace Valnovex.SP3D.StandIn.Host
             command.Stopped += (s, e) => { run.Enabled = true; dirty = true; };
             run.Enabled = false;
             command.Start();
+            dirty = true;
         }
 
         private void OnNodeMouseClick(object sender, TreeNodeMouseClickEventArgs e)
