@@ -243,16 +243,7 @@ Public Class frmWitz
         Try
             Dim oBo As Valnovex.SP3D.Common.Middle.BusinessObject = oNode.Tag
             gFrmLog.Reference(1) = oBo.ToString
-            Dim sFileName As String = Nothing
-            Select Case FileNameCreation
-                Case FileNameCreationMode.UseObid
-                    sFileName = ModWitz.ObidString(oBo)
-                Case FileNameCreationMode.UseName
-                    sFileName = oBo.ToString
-                Case Else
-                    sFileName = ModWitz.ObidString(oBo)
-            End Select
-            Dim sFullName As String = Path.Combine(sDir, sFileName & ".fin")
+            Dim sFullName As String = CreateFinFileName(oNode, sDir)
             ' Old result lines are dropped so the node shows only the outcome of this run.
             oNode.Nodes.Clear()
             Dim sError As String = ""
