@@ -22,7 +22,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 		#endregion
 
 		#region Aspects and Output Ports
-		[Valnovex.SP3D.Common.Middle.Aspect("Symbolic", "Simple Physical Aspect", Valnovex.SP3D.Common.Middle.AspectID.Physical)]
+		[Valnovex.SP3D.Common.Middle.Aspect("Symbolic", "Simple Physical Aspect", Valnovex.SP3D.Common.Middle.AspectID.SimplePhysical)]
 		public Valnovex.SP3D.Common.Middle.AspectDefinition m_PhysicalAspect;
 		#endregion
 

@@ -5,7 +5,7 @@ using System.Collections.Generic;
 
 namespace Valnovex.SP3D.Common.Middle
 {
-    public enum AspectID { SimplePhysical = 1, Physical = 2 }
+    public enum AspectID { SimplePhysical = 1 }
     public enum CacheOptionType { NonCached, Cached, Cacheable, Generic }
 
     [AttributeUsage(AttributeTargets.Class)]
