@@ -157,7 +157,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     if (height1 != 0)
                     {
                         innerArcEndAngle = 179.9;
-                        innerArcStartAngle = Math.PI;
+                        innerArcStartAngle = 180;
                         outerArcAngle1 = ((Math.Asin((edgeOffset + thickness1) / ((diameter1 / 2) + thickness1))) * 180 / Math.PI);
                         outerArcAngle2 = ((Math.Asin((thickness1) / ((diameter1 / 2) + thickness1))) * 180 / Math.PI);
                     }
@@ -350,9 +350,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                             aSymbolGeomHelper.ActivePosition = new Position(0.0, 0.0, 0.0);
                             aSymbolGeomHelper.SetOrientation(new Vector(1.0, 0.0, 0.0), new Vector(0.0, 1.0, 0.0));
                             rotation.SetIdentity();
-                            // Here the first rotation is about X rather than Z, unlike the width2
-                            // >= 0 block.
-                            rotation.Rotate((Math.PI + (outerGapAngle * Math.PI / 180)), new Vector(1, 0, 0));
+                            // Here the first rotation is about Z, as in the width2 >= 0 block.
+                            rotation.Rotate((Math.PI + (outerGapAngle * Math.PI / 180)), new Vector(0.0, 0.0, 1.0));
                             Arc3d arc1 = aSymbolGeomHelper.CreateArc(null, (diameter1 / 2) + thickness1, ((-outerEndAngle) - outerGapAngle) * Math.PI / 180);
                             arc1.Transform(rotation);
 
@@ -380,7 +379,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                             aSymbolGeomHelper.SetOrientation(new Vector(1.0, 0.0, 0.0), new Vector(0.0, 1.0, 0.0));
                             rotation = new Matrix4X4();
                             rotation.SetIdentity();
-                            rotation.Rotate((Math.PI + (innerGapAngle * Math.PI / 180)), new Vector(1, 0, 0));
+                            rotation.Rotate((Math.PI + (innerGapAngle * Math.PI / 180)), new Vector(0.0, 0.0, 1.0));
                             Arc3d arc = aSymbolGeomHelper.CreateArc(null, (diameter1 / 2), ((-innerEndAngle) - innerGapAngle) * Math.PI / 180);
                             arc.Transform(rotation);
 
@@ -792,9 +791,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                         curves.Add(arc);
 
                         Vector ex = new Vector(1, 0, 0);
-                        // This solid is extruded by width1, while its profile lies in the plane x
-                        // = -width2 / 2.
-                        Projection3d aProj = new Projection3d(new ComplexString3d(curves), ex, width1, true);
+                        // This solid is extruded by width2 from its profile plane x = -width2 / 2.
+                        Projection3d aProj = new Projection3d(new ComplexString3d(curves), ex, width2, true);
                         outputs.Add(outputName + "side1", aProj);
                     }
                 }
