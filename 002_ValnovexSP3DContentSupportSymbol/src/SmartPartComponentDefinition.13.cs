@@ -43,10 +43,9 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 totalPipeRows = GetNumRows(Convert.ToDouble(boltRows[1]), Convert.ToDouble(boltRows[9]), Convert.ToDouble(boltRows[17]));
                 totalPlateRows = GetNumRows(Convert.ToDouble(boltRows[5]), Convert.ToDouble(boltRows[13]), Convert.ToDouble(boltRows[21]));
                 
-                // Each row is guarded by its own quantity as well as by the count, so a later row
-                // with a positive quantity is still skipped whenever an earlier row is empty and
-                // the count is smaller than its index.
-                for (j = 0; j < totalPipeRows; j++)
+                // Each row is guarded by its own quantity, so a later row with a positive quantity
+                // is still created when an earlier row is empty.
+                for (j = 0; j < 3; j++)
                 {
                     if (j == 0 && Convert.ToDouble(boltRows[1]) > 0)
                         AddBoltsByRow(width, Convert.ToDouble(boltRows[1]), Convert.ToDouble(boltRows[2]), Convert.ToDouble(boltRows[3]), pindiameter, pinLength, Convert.ToDouble(boltRows[0]), 0.00, 1.00, outputs, outputName + "bolt", "Bolts", rotAngle, isRaiser, 0.00);
@@ -56,7 +55,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                         AddBoltsByRow(width, Convert.ToDouble(boltRows[17]), Convert.ToDouble(boltRows[18]), Convert.ToDouble(boltRows[19]), pindiameter, pinLength, Convert.ToDouble(boltRows[16]), 0.00, 5.00, outputs, outputName + "bolt", "Bolts", rotAngle, isRaiser, 0.00);
                 }
 
-                for (j = 0; j < totalPlateRows; j++)
+                for (j = 0; j < 3; j++)
                 {
                     if (j == 0 && Convert.ToDouble(boltRows[5]) > 0)
                         AddBoltsByRow(width, Convert.ToDouble(boltRows[5]), Convert.ToDouble(boltRows[6]), Convert.ToDouble(boltRows[7]), pindiameter, pinLength, Convert.ToDouble(boltRows[4]), angle1, 2.00, outputs, outputName + "bolt", "Bolts", rotAngle, isRaiser, 0.00);
