@@ -529,9 +529,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                                     hArc3d.Transform(trans);
                                     curves.Add(hArc3d);
 
-                                    // The collection is replaced here, so the arc added just above
-                                    // is not part of this curve.
-                                    curves = new Collection<ICurve>();
                                     line = new Line3d(new Position(-width1 / 2, gap2 / 2 + thickness1 + dim1, -length1), new Position(-width1 / 2, gap2 / 2 + thickness1 + dim1, -height2));
                                     curves.Add(line);
                                     line = new Line3d(new Position(-width1 / 2, gap2 / 2 + thickness1 + dim1, -height2), new Position(-width1 / 2, diameter1 / 2 + thickness1 + dim2, 0));
