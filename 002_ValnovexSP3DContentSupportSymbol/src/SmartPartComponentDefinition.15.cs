@@ -199,10 +199,10 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 }
 
                 Matrix4X4 nutM = new Matrix4X4();
-                // The nut sits at the far end of the opening, on the part's local Z axis. Unlike
-                // the other outputs, its matrix is built fresh and does not use the caller's
-                // matrix.
+                // The nut sits at the far end of the opening, on the part's local Z axis. Like
+                // the other outputs, it is then placed with the caller's matrix.
                 nutM.Origin = new Position(0, 0, Clevis.Opening1);
+                nutM.MultiplyMatrix(matrix);
                 AddNut(Clevis.nut, nutM, outputs, output + "Nut");
 
                 if (isRoundEndpresent && isSideBlockPresent)
@@ -250,12 +250,9 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             catch
             {
                 ToDoListMessage = new Valnovex.SP3D.Common.Middle.Services.ToDoListMessage(ToDoMessageTypes.ToDoMessageTypeError, SmartPartLocalizer.GetString(195, "Error in adding EyeNut Inputs"));
+                // Runs only in the catch, so the endIndex set by AddNutInputs is kept on success.
+                endIndex = ++startIndex;
             }
-            // Runs after the try as well as the catch, so the endIndex set by AddNutInputs is
-            // replaced by startIndex + 1. startIndex still points at the first nut slot here, so
-            // callers get the slot after the eye nut's own six inputs rather than after the nut
-            // inputs.
-            endIndex = ++startIndex;
         }
         /// <summary>
         ///AddEyeNutOutputs
@@ -397,7 +394,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 
                 // Right leg, mirroring line1stTop. The path order is left leg, bottom arc, right
                 // leg, which makes a continuous path for ComplexString3d.
-                Line3d bottomPlate2 = new Line3d(new Position(eyeNut.InnerWidth1 / 2 + eyeNut.Thickness1 / 2, 0.0, eyeNut.OverLength1), new Position(eyeNut.InnerWidth2 / 2 + eyeNut.Thickness1 / 2, 0.0, eyeNut.OverLength1 - eyeNut.InnerLength1));
+                Line3d bottomPlate2 = new Line3d(new Position(eyeNut.InnerWidth2 / 2 + eyeNut.Thickness1 / 2, 0.0, eyeNut.OverLength1 - eyeNut.InnerLength1), new Position(eyeNut.InnerWidth1 / 2 + eyeNut.Thickness1 / 2, 0.0, eyeNut.OverLength1));
                 curveColl.Add(bottomPlate2);
 
                 outputCount++;
@@ -506,7 +503,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     "Error in adding YokeClamp Inputs"));
             }
             // Returns the index of the last input added, TopBlockWidth, rather than the next free
-            // index. This differs from AddEyeNutInputs.
+            // index, as AddEyeNutInputs does.
             endIndex = startIndex;
         }
         #endregion
