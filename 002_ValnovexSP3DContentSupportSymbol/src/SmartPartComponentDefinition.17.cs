@@ -310,11 +310,11 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 {
                     // Pads are drawn only when all three dimensions are positive. Block1 sits
                     // above the level Diameter1 / 2 + Gap1 and Block2 sits directly below it.
-                    // Unlike the U-bolts, these use the raw dc[i] with no -Width3 / 2 shift.
+                    // Like the U-bolts, these use dc[i] with the -Width3 / 2 shift.
                     if (yokeClamp.Height1 > 0 && yokeClamp.Width1 > 0 && yokeClamp.Length1 > 0)
                     {
                         aGeomHelper = new Interafces.Services.SymbolGeometryHelper();
-                        aGeomHelper.ActivePosition = new Interafces.Position(dc[i], 0, yokeClamp.Diameter1 / 2 + yokeClamp.Gap1);
+                        aGeomHelper.ActivePosition = new Interafces.Position(dc[i] - yokeClamp.Width3 / 2, 0, yokeClamp.Diameter1 / 2 + yokeClamp.Gap1);
                         aGeomHelper.SetOrientation(new Interafces.Vector(1, 0, 0), new Interafces.Vector(0, 1, 0));
                         Interafces.Projection3d dBox = aGeomHelper.CreateBox(null, yokeClamp.Length1, yokeClamp.Width1, yokeClamp.Height1);
                         dBox.Transform(matrix);
@@ -324,7 +324,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     if (yokeClamp.Height2 > 0 && yokeClamp.Width2 > 0 && yokeClamp.Length2 > 0)
                     {
                         aGeomHelper = new Interafces.Services.SymbolGeometryHelper();
-                        aGeomHelper.ActivePosition = new Interafces.Position(dc[i], 0, yokeClamp.Diameter1 / 2 + yokeClamp.Gap1 - yokeClamp.Height2);
+                        aGeomHelper.ActivePosition = new Interafces.Position(dc[i] - yokeClamp.Width3 / 2, 0, yokeClamp.Diameter1 / 2 + yokeClamp.Gap1 - yokeClamp.Height2);
                         aGeomHelper.SetOrientation(new Interafces.Vector(1, 0, 0), new Interafces.Vector(0, 1, 0));
                         Interafces.Projection3d dBox = aGeomHelper.CreateBox(null, yokeClamp.Length2, yokeClamp.Width2, yokeClamp.Height2);
                         dBox.Transform(matrix);
