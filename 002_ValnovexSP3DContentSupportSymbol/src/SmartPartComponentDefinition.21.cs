@@ -69,7 +69,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     {
                         // With a flat bottom end, half of Diameter1 stands in for the curved end
                         // in the depth.
-                        oGeometryHelper.ActivePosition = new Position(-(blockClamp.Width4 / 2), -(blockClamp.Length4 / 2), -(midPlateDataBotShape.length1 + (blockClamp.Diameter1 / 2) + blockClamp.Thickness4 + blockClamp.Thickness3));
+                        oGeometryHelper.ActivePosition = new Position(-(blockClamp.Width3 / 2), -(blockClamp.Length3 / 2), -(midPlateDataBotShape.length1 + (blockClamp.Diameter1 / 2) + blockClamp.Thickness4 + blockClamp.Thickness3));
                         basePlate = oGeometryHelper.CreateBox(null, blockClamp.Width3, blockClamp.Length3, blockClamp.Thickness3, 9);
                         oTransform.Rotate(Math.PI * 1.5, new Vector(0, 0, 1));
                         basePlate.Transform(oTransform);
@@ -458,47 +458,28 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                         // which matches the X-spaced pair of clamp shapes.
                         AddBoltsByRow(blockClamp.Length1 + blockClamp.Offset3, blockClamp.Multi1Qty, blockClamp.Multi1LocateBy, blockClamp.Multi1Location, blockClamp.Pin1Diameter, blockClamp.Pin1Length, -(blockClamp.Offset4), 90, 1, outputs, $"{outputName}Bolt", $"{outputName}Bolt");
                         // The bolt keys are built as prefix, row number and index, so Bolt10 and
-                        // Bolt11 are the first two bolts of row 1. Only those two get the caller's
-                        // matrix here. If the row produced fewer than two bolts, the lookup throws
-                        // and the catch reports the error.
-                        Projection3d firstRowBolt1 = (Projection3d)outputs[$"{outputName}Bolt10"];
-                        firstRowBolt1.Transform(matrix);
-                        Projection3d firstRowBolt2 = (Projection3d)outputs[$"{outputName}Bolt11"];
-                        firstRowBolt2.Transform(matrix);
+                        // Bolt11 are the first two bolts of row 1. Every bolt of the row gets the
+                        // caller's matrix here.
+                        TransformBoltRow(outputs, $"{outputName}Bolt1", blockClamp.Multi1Qty, matrix);
                         AddBoltsByRow(blockClamp.Length1 + blockClamp.Offset3, blockClamp.Multi2Qty, blockClamp.Multi2LocateBy, blockClamp.Multi2Location, blockClamp.Pin1Diameter, blockClamp.Pin1Length, blockClamp.Offset5, 90, 2, outputs, $"{outputName}Bolt", $"{outputName}Bolt");
-                        Projection3d secondRowBolt1 = (Projection3d)outputs[$"{outputName}Bolt20"];
-                        secondRowBolt1.Transform(matrix);
-                        Projection3d secondRowBolt2 = (Projection3d)outputs[$"{outputName}Bolt21"];
-                        secondRowBolt2.Transform(matrix);
+                        TransformBoltRow(outputs, $"{outputName}Bolt2", blockClamp.Multi2Qty, matrix);
                     }
                     else if (blockClamp.Diameter1 > 0 && blockClamp.Diameter2 > 0 && blockClamp.Offset1 > 0)
                     {
                         // With two clamp shapes spaced by Offset1, the bolt span is widened to
                         // Width1 + Offset1.
                         AddBoltsByRow(blockClamp.Width1 + blockClamp.Offset1, blockClamp.Multi1Qty, blockClamp.Multi1LocateBy, blockClamp.Multi1Location, blockClamp.Pin1Diameter, blockClamp.Pin1Length, -(blockClamp.Offset4), 90, 1, outputs, $"{outputName}Bolt", $"{outputName}Bolt");
-                        Projection3d firstRowBolt1 = (Projection3d)outputs[$"{outputName}Bolt10"];
-                        firstRowBolt1.Transform(matrix);
-                        Projection3d firstRowBolt2 = (Projection3d)outputs[$"{outputName}Bolt11"];
-                        firstRowBolt2.Transform(matrix);
+                        TransformBoltRow(outputs, $"{outputName}Bolt1", blockClamp.Multi1Qty, matrix);
                         AddBoltsByRow(blockClamp.Width1 + blockClamp.Offset1, blockClamp.Multi2Qty, blockClamp.Multi2LocateBy, blockClamp.Multi2Location, blockClamp.Pin1Diameter, blockClamp.Pin1Length, blockClamp.Offset5, 90, 2, outputs, $"{outputName}Bolt", $"{outputName}Bolt");
-                        Projection3d secondRowBolt1 = (Projection3d)outputs[$"{outputName}Bolt20"];
-                        secondRowBolt1.Transform(matrix);
-                        Projection3d secondRowBolt2 = (Projection3d)outputs[$"{outputName}Bolt21"];
-                        secondRowBolt2.Transform(matrix);
+                        TransformBoltRow(outputs, $"{outputName}Bolt2", blockClamp.Multi2Qty, matrix);
                     }
                     else
                     {
                         // With a single clamp shape, the bolt span is Length1 alone.
                         AddBoltsByRow(blockClamp.Length1, blockClamp.Multi1Qty, blockClamp.Multi1LocateBy, blockClamp.Multi1Location, blockClamp.Pin1Diameter, blockClamp.Pin1Length, -(blockClamp.Offset4), 90, 1, outputs, $"{outputName}Bolt", $"{outputName}Bolt");
-                        Projection3d firstRowBolt1 = (Projection3d)outputs[$"{outputName}Bolt10"];
-                        firstRowBolt1.Transform(matrix);
-                        Projection3d firstRowBolt2 = (Projection3d)outputs[$"{outputName}Bolt11"];
-                        firstRowBolt2.Transform(matrix);
+                        TransformBoltRow(outputs, $"{outputName}Bolt1", blockClamp.Multi1Qty, matrix);
                         AddBoltsByRow(blockClamp.Length1, blockClamp.Multi2Qty, blockClamp.Multi2LocateBy, blockClamp.Multi2Location, blockClamp.Pin1Diameter, blockClamp.Pin1Length, blockClamp.Offset5, 90, 2, outputs, $"{outputName}Bolt", $"{outputName}Bolt");
-                        Projection3d secondRowBolt1 = (Projection3d)outputs[$"{outputName}Bolt20"];
-                        secondRowBolt1.Transform(matrix);
-                        Projection3d secondRowBolt2 = (Projection3d)outputs[$"{outputName}Bolt21"];
-                        secondRowBolt2.Transform(matrix);
+                        TransformBoltRow(outputs, $"{outputName}Bolt2", blockClamp.Multi2Qty, matrix);
                     }
                 }
             }
@@ -510,6 +491,15 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 if (ToDoListMessage == null)
                     ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.ToDoMessageError, SmartPartLocalizer.GetString(153, "Error in AddBlockClamp"));
             }
+        }
+
+        /// <summary>
+        /// Applies the matrix to each bolt of one row, keyed by row prefix and index.
+        /// </summary>
+        private void TransformBoltRow(OutputDictionary outputs, string rowKeyPrefix, double qty, Matrix4X4 matrix)
+        {
+            for (int i = 0; i < qty; i++)
+                ((Projection3d)outputs[$"{rowKeyPrefix}{i}"]).Transform(matrix);
         }
     }
 }
