@@ -166,6 +166,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 // and leaves the side line unchanged.
                 if (angle[3] >= 270 && angle[3] <= 360)
                 {
+                    if (angle[3] == 360)
+                        ang[3] = 90;
                     angledLines.SideLine4.StartY = Math.Cos(ang[3] * (Math.PI / 180)) * (radius + thickness2);
                     angledLines.SideLine4.StartZ = Math.Sin(ang[3] * (Math.PI / 180)) * (radius + thickness2);
                     angledLines.SideLine4.EndY = Math.Cos(ang[3] * (Math.PI / 180)) * radius;
