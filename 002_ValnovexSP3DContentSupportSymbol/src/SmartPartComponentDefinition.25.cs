@@ -321,7 +321,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                                 matrix4X.SetIdentity();
                                 matrix4X.Rotate(System.Math.PI / 2, new Vector(0, 1, 0));
                                 projection3d2.Transform(matrix4X);
-                                projection3d2.Transform(matrix);
                                 matrix4X = new Matrix4X4();
                                 matrix4X.SetIdentity();
                                 matrix4X.Rotate(System.Math.PI / 2, new Vector(0, 0, 1));
@@ -342,7 +341,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                                 matrix4X.Rotate(System.Math.PI / 2, new Vector(0, 1, 0));
                                 projection3d.Transform(matrix4X);
                                 projection3d.Transform(matrix);
-                                projection3d.Transform(matrix);
                                 outputs.Add(outputName + "CenterType1", projection3d);
                                 symbolGeometryHelper = new SymbolGeometryHelper();
                                 symbolGeometryHelper.ActivePosition = new Position(-rod.offset1 - rod.diameter1 / 2, 0, -rod.rodDiameter / 2);
@@ -352,7 +350,6 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                                 matrix4X.SetIdentity();
                                 matrix4X.Rotate(System.Math.PI / 2, new Vector(0, 1, 0));
                                 projection3d2.Transform(matrix4X);
-                                projection3d2.Transform(matrix);
                                 matrix4X = new Matrix4X4();
                                 matrix4X.SetIdentity();
                                 matrix4X.Rotate(System.Math.PI / 2, new Vector(0, 0, 1));
