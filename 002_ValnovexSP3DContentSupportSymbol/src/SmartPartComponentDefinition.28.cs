@@ -226,7 +226,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     point18.Z = geometricRadius - protectSaddle.Thickness1;
 
                     point19.Y = Math.Tan(angle1) * (geometricRadius);
-                    point20.Y = Math.Tan(angle1) * (geometricRadius - protectSaddle.Thickness1) - correction2 - correction1;
+                    point20.Y = Math.Tan(angle1) * (geometricRadius - protectSaddle.Thickness1) - correction2 - correction2;
 
                     point19.Z = geometricRadius;
                     point20.Z = geometricRadius - protectSaddle.Thickness1;
