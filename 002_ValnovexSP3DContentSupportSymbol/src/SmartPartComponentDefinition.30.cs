@@ -231,16 +231,16 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     if (clevisHgr.Height5 < 0.5 * clevisHgr.Diameter1 + clevisHgr.Pin1Diameter)
                         clevisHgr.Height5 =  clevisHgr.RodTakeOut - 0.5 * clevisHgr.Pin1Diameter;
 
-                    // Sin(pi/4) is about 0.7071, so Height6 becomes about 0.7071 * Diameter1. For
+                    // Sin(pi/4) is about 0.7071, so Height7 becomes about 0.7071 * Diameter1. For
                     // example, Diameter1 100 gives about 70.7.
                     if (clevisHgr.ClevisBotShp >= 2 - 1e-06 && 
-                        clevisHgr.ClevisTopShp <= 2 + 1e-06 &&
+                        clevisHgr.ClevisBotShp <= 2 + 1e-06 &&
                         clevisHgr.Height7 <= 0)//0 is the entrance minimal for Height7
-                        clevisHgr.Height6 = 0.5 *clevisHgr.Diameter1/System.Math.Sin(System.Math.Atan(1)*4/4);
+                        clevisHgr.Height7 = 0.5 *clevisHgr.Diameter1/System.Math.Sin(System.Math.Atan(1)*4/4);
   
                     //Height6 is out of default value/range
                     if (clevisHgr.ClevisBotShp >= 2 - 1e-06 &&
-                        clevisHgr.ClevisTopShp <= 2 + 1e-06 && 
+                        clevisHgr.ClevisBotShp <= 2 + 1e-06 && 
                         clevisHgr.Height6 <= 0)//0 is the entrance minimal for Height6
                         clevisHgr.Height6 = clevisHgr.Height7 - 0.5 * clevisHgr.Diameter1;
 
@@ -587,7 +587,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                             // The wrap is centred at radius Diameter1/2 + Thickness2/2. For
                             // example, Diameter1 100, Thickness2 10 and Thickness4 6 give faces at
                             // 52 and 58.
-                            Line3d line7 = new Line3d(new Position(-clevisHgr.Width2 / 2, -(clevisHgr.Diameter1 / 2 + clevisHgr.Thickness2 / 2) - clevisHgr.Thickness4 / 2, clevisHgr.Height5),
+                            Line3d line7 = new Line3d(new Position(-clevisHgr.Width2 / 2, -(clevisHgr.Diameter1 / 2 + clevisHgr.Thickness2 / 2) - clevisHgr.Thickness4 / 2, clevisHgr.Height8),
                                 new Position(-clevisHgr.Width2 / 2, -(clevisHgr.Diameter1 / 2 + clevisHgr.Thickness2 / 2) - clevisHgr.Thickness4 / 2, 0));
                             strColl9.Add(line7);
 
