@@ -582,7 +582,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 }
 
                 // The same sweep options apply to every catalogue section swept below.
-                SweepOptions sweepOptions = SweepOptions.Infinite;
+                SweepOptions sweepOptions = SweepOptions.StartEndCapped;
 
                 // ============== Vertical and Horizontal Plate ===========================
                 // Create the vertical section for the Vertical Plate. Section is connected to base plate 

@@ -105,7 +105,7 @@ namespace Valnovex.SP3D.Common.Middle
 
     public enum GeometryIntersectionType { None, Point, Overlap }
     public enum SurfaceSweepOptions { SurfaceSweep_Natural, Mitered, SweepPlanarProfileOnly }
-    public enum SweepOptions { Infinite, StartEndCapped, TranslateAndRotate }
+    public enum SweepOptions { StartEndCapped, TranslateAndRotate }
 
     public abstract class Curve3d : Geometry3d, ICurve
     {
