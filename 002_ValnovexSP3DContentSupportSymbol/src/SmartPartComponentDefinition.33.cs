@@ -334,9 +334,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     oCollector1.Add(myRodArc1);
                     oCollector1.Add(new Line3d(new Position(-swivel.Width3 / 2 - swivel.Thickness2, rod1Act2, rod2Act2), new Position(-swivel.Width3 / 2 - swivel.Thickness2, rod1Act2 - Q, rod2Act2 + Z)));
                     oCollector1.Add(new Line3d(new Position(-swivel.Width3 / 2 - swivel.Thickness2, rod1Act2 - Q, rod2Act2 + Z), new Position(-swivel.Width3 / 2 - swivel.Thickness2, griplen2 - Q, rodOffMid2 + Z)));
-                    // The start point uses rodOffMid, not rodOffMid2, so it meets the end of the
-                    // line above only when the two widths give the same alphBiga.
-                    oCollector1.Add(new Line3d(new Position(-swivel.Width3 / 2 - swivel.Thickness2, griplen2 - Q, rodOffMid + Z), new Position(-swivel.Width3 / 2 - swivel.Thickness2, griplen2, rodOffMid2)));
+                    // The start point uses rodOffMid2, so it meets the end of the line above.
+                    oCollector1.Add(new Line3d(new Position(-swivel.Width3 / 2 - swivel.Thickness2, griplen2 - Q, rodOffMid2 + Z), new Position(-swivel.Width3 / 2 - swivel.Thickness2, griplen2, rodOffMid2)));
 
                     //direction of cross plate assembling (x-dir)
 
