@@ -315,6 +315,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                         }
                     }
 
+                    xlocation = 0;
                     if (RightBeamClip.Bolt.BoltLength != 0 && RightBeamClip.Bolt.BoltLength != 0 && RightBeamClip.ShapeType != 7)
                     {
                         if (RightBeamClip.ShapeType == 1)
