@@ -342,11 +342,10 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                                     nutInputs.ShapeType = beamClip.Bolt.HeadType;
 
                                     nutMatrix = new Matrix4X4();
-                                    // This z leaves out the ClipThickness term that the bolt start
-                                    // above includes, so Nut1 sits ClipThickness below the shank
-                                    // top. With the numbers above and BoltLength 60 and
-                                    // HeadThickness 8, the shank top is at 8 and Nut1 is at 2.
-                                    nutMatrix.Origin = new Position(0, -beamClip.BoltOffset, beamClip.Bolt.BoltLength - beamClip.ClipHeight1 + beamClip.ClipHeight2 + clampThickness - beamClip.Bolt.HeadThickness);
+                                    // Nut1 sits at the shank top: the bolt start plus BoltLength
+                                    // minus HeadThickness. With the numbers above and BoltLength 60
+                                    // and HeadThickness 8, the shank top and Nut1 are both at 8.
+                                    nutMatrix.Origin = new Position(0, -beamClip.BoltOffset, beamClip.Bolt.BoltLength - beamClip.ClipHeight1 + beamClip.ClipThickness + beamClip.ClipHeight2 + clampThickness - beamClip.Bolt.HeadThickness);
                                     AddNut(nutInputs, nutMatrix, outputs, outputName + "Nut1");
                                     Projection3d nut1 = (Projection3d)outputs[outputName + "Nut1"];
 
