@@ -414,6 +414,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 {
                     placement = new Valnovex.SP3D.Common.Middle.Matrix4X4();
                     placement.Origin = new Valnovex.SP3D.Common.Middle.Position(0, 0, -malleableBeamClampInputs.RodTakeOut - nutData.ShapeLength);
+                    placement.MultiplyMatrix(matrix);
 
                     AddNut(nutData, placement, outputs, outputName + "Nut");
                 }
@@ -462,6 +463,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     {
                         dynamicOutput = (Valnovex.SP3D.Common.Middle.Geometry3d)outputs[keyName];
                         dynamicOutput.Transform(placement);
+                        dynamicOutput.Transform(matrix);
                     }
                 }
             }
