@@ -161,7 +161,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     sg = new SymbolGeometryHelper();
                     transform = new Matrix4X4();
                     transform.Rotate(extensionPlateAngle, new Vector(1, 0, 0));
-                    sg.ActivePosition = new Position((xCent / 2) - extensionPlateThickness, extensionPlateAxialPosition, height / 2 + extensionGap);
+                    sg.ActivePosition = new Position(xCent + extensionPlateThickness / 2, extensionPlateAxialPosition, height / 2 + extensionGap);
                     sg.SetOrientation(new Vector(-1, 0, 0), new Vector(0, 1, 0));
                     Projection3d extPlate2 = sg.CreateBox(null, extensionPlateThickness, extensionPlateLength, extensionPlateHeight);
                     extPlate2.Transform(transform);
@@ -227,11 +227,10 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 
                 length = steelLength;
 
-                // Here only a negative plate length falls back to the steel length, so a zero
-                // length is kept as zero.
-                if (flangePlateLength < 0)
+                // A zero or negative plate length falls back to the full steel length.
+                if (flangePlateLength <= 0)
                     flangePlateLength = steelLength;
-                if (webPlateLength < 0)
+                if (webPlateLength <= 0)
                     webPlateLength = steelLength;
 
                 if (drawAsPlates == true)
@@ -284,7 +283,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     // Each angle outline runs from the gap edge out to the outer edge, up the
                     // vertical leg to height, and back along the top of the horizontal leg. The
                     // second outline mirrors the first across x = 0.
-                    curves.Add(new Line3d(new Position(spacing / 2, originX, 0), new Position(-width / 2, originX, 0)));
+                    curves.Add(new Line3d(new Position(-spacing / 2, originX, 0), new Position(-width / 2, originX, 0)));
                     curves.Add(new Line3d(new Position(-width / 2, originX, 0), new Position(-width / 2, originX, height)));
                     curves.Add(new Line3d(new Position(-width / 2, originX, height), new Position(-width / 2 + webTh, originX, height)));
                     curves.Add(new Line3d(new Position(-width / 2 + webTh, originX, height), new Position(-width / 2 + webTh, originX, flangeTh)));
@@ -322,7 +321,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                         xCent = -width / 2 - (extensionPlateThickness / 2);
 
                     if (extensionPlateHeight == 0)
-                        extensionPlateHeight = ((extensionOffset + extensionGap) * System.Math.Cos(extensionPlateAngle) * System.Math.PI / 180);
+                        extensionPlateHeight = ((extensionOffset + extensionGap) * System.Math.Cos(extensionPlateAngle * System.Math.PI / 180));
 
 
                     sg = new SymbolGeometryHelper();
