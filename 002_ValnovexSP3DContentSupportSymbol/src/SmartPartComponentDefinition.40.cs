@@ -56,19 +56,18 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 if (hasExtension)
                     steelHeight1 = steelHeight1 - extensionGap;
                 beamLocation = steelLength;
-                // Only a negative flange plate length falls back to the beam length. A zero value
-                // is kept, unlike webPlateLength and webVerticalOffset below, where zero also
-                // falls back.
-                if (flangePlateLength < 0) flangePlateLength = steelLength;
+                // A zero or negative flange plate length falls back to the beam length, as do
+                // webPlateLength and webVerticalOffset below.
+                if (flangePlateLength <= 0) flangePlateLength = steelLength;
                 if (webPlateLength <= 0) webPlateLength = steelLength;
                 // The default places the horizontal member at mid-height of the reduced walls.
                 if (webVerticalOffset <= 0) webVerticalOffset = steelHeight1 / 2;
                 if (hasExtension)
                 {
-                    // The width left between the two outer faces, using flangeThickness1 as the
+                    // The width left between the two outer faces, using webThickness1 as the
                     // wall allowance. The extension plates are positioned relative to half of this
                     // value.
-                    extensionWidth = steelwidth - 2 * flangeThickness1;
+                    extensionWidth = steelwidth - 2 * webThickness1;
                 }
                 // Zero or negative length only raises a warning. Drawing still continues, so a
                 // zero-length projection or box may be produced.
@@ -224,11 +223,11 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 // When angle1 is 0 (equal spacings), Tan is 0 and secGen becomes Infinity.
                 secGen = (shoe.LegLowerSpacing / 2 + hypo) / Math.Tan(angle1 * Math.PI / 180);
                 extraGap = secGen + shoe.ShoeHeight - shoe.ShoeThickness2 + pipeDiameter / 2;
-                // The angle is converted to degrees and multiplied by extraGap before being
-                // subtracted from 180, so alpha scales with extraGap. Math.Asin returns NaN when
+                // The sine rule gives the angle opposite extraGap, which is converted to degrees
+                // and subtracted from 180. Math.Asin returns NaN when
                 // its argument is outside [-1, 1], and NaN then flows through beta into the
                 // result.
-                alpha = 180 - Math.Asin(Math.Sin(angle1 * Math.PI / 180) / pipeDiameter / 2) * 180 / Math.PI * extraGap;
+                alpha = 180 - Math.Asin(Math.Sin(angle1 * Math.PI / 180) * extraGap / (pipeDiameter / 2)) * 180 / Math.PI;
                 beta = 180 - (alpha + angle1);
                 // At or beyond 90 degrees the leg is taken to reach the pipe centreline, so the
                 // added height is capped at the radius. Otherwise it is the sagitta r(1 - cos
@@ -328,7 +327,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 // cos(angle). For example, a thickness of 10 at 29.05 degrees gives about 11.44.
                 gamma1 = webThickness1 / Math.Cos(angleat * Math.PI / 180);
 
-                halfflangeThickness = steelLength1 / 2;
+                halfflangeThickness = -steelLength1 / 2;
 
                 // These checks only post to-do messages and do not stop drawing. Each one
                 // overwrites the previous one, so only the last failing check is shown.
@@ -385,8 +384,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 }
                 else
                 {
-                    // The solid profile is traced at Y = +L/2 and then projected a further L along
-                    // +Y, so unlike the plate mode it is not centred on Y = 0.
+                    // The solid profile is traced at Y = -L/2 and then projected L along
+                    // +Y, so like the plate mode it is centred on Y = 0.
                     curCollection.Add(new Line3d(new Position(-steelWidth1 / 2, halfflangeThickness, 0), new Position(steelWidth1 / 2, halfflangeThickness, 0)));
                     curCollection.Add(new Line3d(new Position(steelWidth1 / 2, halfflangeThickness, 0), new Position(steelWidth1 / 2, halfflangeThickness, flangeThickness1)));
                     curCollection.Add(new Line3d(new Position(steelWidth1 / 2, halfflangeThickness, flangeThickness1), new Position(lowerLegSpacing / 2 + gamma1, halfflangeThickness, flangeThickness1)));
