@@ -421,7 +421,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     flag_1 = true;
                 // flag_2 records whether a usable section was named. When it is true, the section
                 // is looked up and its dimensions can replace the typed ones.
-                if ((shoe.SectionStandard != "") && (shoe.SectionName != "No Value") && (shoe.SectionStandard != "") && (shoe.SectionStandard != "No Value") && (shoe.SectionType != "") && (shoe.SectionType != "No Value") && ((((object)shoe.SectionStandard) != null) && (((object)shoe.SectionName) != null)))
+                if ((shoe.SectionStandard != "") && (shoe.SectionName != "No Value") && (shoe.SectionName != "") && (shoe.SectionStandard != "No Value") && (shoe.SectionType != "") && (shoe.SectionType != "No Value") && ((((object)shoe.SectionStandard) != null) && (((object)shoe.SectionName) != null)))
                 {
                     flag_2 = true;
                     steelMember_1 = GetSectionDataFromSection(shoe.SectionStandard, shoe.SectionType, shoe.SectionName);
@@ -547,6 +547,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     case 6:
                         shoe.ShoeSpacing = num_1 - 2d * num_7;
                         num_3 = GetLegWidthOnTop(shoe);
+                        num_10 = LegHeightToPipe(num_3, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
                         DrawBeam_2L(num_1, num_10, shoe.ShoeLength, num_8, num_7, shoe.ShoeSpacing, flag_1, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, num_4, num_6, num_5, shoe.SlopeAngle, shoe.TopPlateOffset, shoe.HorizontalPlateLength, shoe.VerticalPlateLength, 0d);
                         break;
 
