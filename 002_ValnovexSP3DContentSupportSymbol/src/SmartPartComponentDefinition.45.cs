@@ -210,6 +210,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     foreach (BusinessObject item in sizeParts)
                     {
                         var itemProperties = item.GetAllProperties();
+                        hasLimitMinLoad = false;
+                        hasLimitMaxLoad = false;
                         var minSizePropertyValue = itemProperties.Where(property => property.PropertyInfo.InterfaceInfo.Name == "IJUAhsMinSize");
                         if(minSizePropertyValue.Count()>0)
                          minSizeFilter = minSizePropertyValue.Where(property => property.PropertyInfo.Name == "MinSize");
@@ -256,9 +258,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                         // The load limits are tested only once the size is in range.
                         if ((minSize <= compSize && maxSize >= compSize))
                         {
-                            // The load flags and values are not cleared between rows. Once any row
-                            // has supplied a load limit, later rows without that interface are
-                            // still tested against it.
+                            // The load flags are cleared for each row, so a row without a load
+                            // interface is not tested against load.
                             if(hasLimitMinLoad)
                             {
                                 if((minLoad > load))
@@ -342,6 +343,10 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     foreach (BusinessObject item in travelParts)
                     {                        
                         var itemProperties = item.GetAllProperties();
+                        hasLimitMinLoad = false;
+                        hasLimitMaxLoad = false;
+                        hasLimitMinSize = false;
+                        hasLimitMaxSize = false;
                         var minTTValues = itemProperties.Where(property => property.PropertyInfo.InterfaceInfo.Name == "IJUAhsMinTT");
                         if(minTTValues.Count()>0)
                             minTTPropertyValues = minTTValues.Where(property => property.PropertyInfo.Name == "MinTT");
@@ -373,8 +378,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                         }
 
                         // Unlike the size table, size limits here are optional per row. A row
-                        // without them is not filtered by size unless an earlier row set a limit,
-                        // because these flags are also kept across rows.
+                        // without them is not filtered by size, because these flags are also
+                        // cleared for each row.
                         var minSizeValues = itemProperties.Where(property => property.PropertyInfo.InterfaceInfo.Name == "IJUAhsMinSize");
                         if (minSizeValues != null)
                         {
