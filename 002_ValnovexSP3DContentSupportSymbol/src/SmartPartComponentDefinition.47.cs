@@ -559,8 +559,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 //Add to the list of componet names
                 objectColl.Add(outputName + "BOT_CYL_1");
 
-                Line3d bottomline = new Line3d(new Position(eyeNut.InnerWidth1 / 2 + eyeNut.Thickness1 / 2, 0, eyeNut.OverLength1),
-                    new Position(eyeNut.InnerWidth2 / 2 + eyeNut.Thickness1 / 2, 0, eyeNut.OverLength1 - eyeNut.InnerLength1));
+                Line3d bottomline = new Line3d(new Position(eyeNut.InnerWidth2 / 2 + eyeNut.Thickness1 / 2, 0, eyeNut.OverLength1 - eyeNut.InnerLength1),
+                    new Position(eyeNut.InnerWidth1 / 2 + eyeNut.Thickness1 / 2, 0, eyeNut.OverLength1));
                 complexCurves.Add(bottomline);
                 index += 1;
                 outputs.Add(outputName + "BOT_CYL_2", bottomline);
