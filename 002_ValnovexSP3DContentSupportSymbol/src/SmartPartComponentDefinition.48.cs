@@ -190,10 +190,9 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 
 					try
 					{
-						// ShapeType reads the codelist attribute "SimpShapeType" on the
-						// IJUAhsShapeType interface. The interface and attribute names differ
-						// here, unlike the other reads.
-						wbaInputs.ShapeType = ((PropertyValueCodelist)weldingPad.GetPropertyValue("IJUAhsShapeType", "SimpShapeType")).PropValue;
+						// ShapeType reads the codelist attribute "ShapeType" on the
+						// IJUAhsShapeType interface.
+						wbaInputs.ShapeType = ((PropertyValueCodelist)weldingPad.GetPropertyValue("IJUAhsShapeType", "ShapeType")).PropValue;
 					}
 					catch
 					{
