@@ -136,7 +136,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                         chamfXOffset = input.Offset1 * System.Math.Cos(tempAngle);
                         chamfYOffset = input.Offset1 * System.Math.Sin(tempAngle);
                         tempAngle2 = (angle1 - System.Math.PI) / 2 * 180 / System.Math.PI;
-                        tempVal2 = 90 + tempAngle2;
+                        tempVal2 = 180 - tempAngle2;
                     }
                     else
                     {
@@ -212,9 +212,9 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 {
                     surface1.Intersect(pipeOutline, out curveIntersections, out graphicIntersectionStatus);
 
-                    // A null result is read as the sloped right edge missing the pipe outline, so
-                    // a tilted edge is forced and Angle4 defaults to 45 degrees.
-                    if (curveIntersections == null)
+                    // A null or empty result is read as the sloped right edge missing the pipe
+                    // outline, so a tilted edge is forced and Angle4 defaults to 45 degrees.
+                    if (curveIntersections == null || curveIntersections.Count == 0)
                     {// Pipe need not be intersected since angle2 is more thus to make it a elbow lug
                         hasAngle4 = true;
                         if (angle4 == 0)
