@@ -47,14 +47,20 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 // AddNut already places the nut with nutMatrix. The turnbuckle matrix is applied
                 // on top of that by the loop at the end.
                 AddNut(turnbuckle.Nut, nutMatrix, outputs, outputName + "Nut1");
-                outputCounter++;
-                outputNames[outputCounter] = outputName + "Nut1";
+                if (turnbuckle.Nut.ShapeWidth1 > 0.0 && turnbuckle.Nut.ShapeLength != 0.0)
+                {
+                    outputCounter++;
+                    outputNames[outputCounter] = outputName + "Nut1";
+                }
                 // Nut2 is offset by its own ShapeLength so that it ends at the bottom of the tube
                 // instead of starting there. In the example, a 10 long nut spans -90 to -80.
                 nutMatrix.Origin = new Position(0.0, 0.0, -rodTakeOut - (turnbuckle.Opening1 - rodTakeOut) / 2.0 - turnbuckle.Nut.ShapeLength);
                 AddNut(turnbuckle.Nut, nutMatrix, outputs, outputName + "Nut2");
-                outputCounter++;
-                outputNames[outputCounter] = outputName + "Nut2";
+                if (turnbuckle.Nut.ShapeWidth1 > 0.0 && turnbuckle.Nut.ShapeLength != 0.0)
+                {
+                    outputCounter++;
+                    outputNames[outputCounter] = outputName + "Nut2";
+                }
 
                 if (turnbuckle.Length2 > 0.0 && turnbuckle.Width2 > 0.0 && turnbuckle.Thickness2 > 0.0)
                 {
