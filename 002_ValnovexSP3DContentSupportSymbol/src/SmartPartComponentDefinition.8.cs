@@ -105,7 +105,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             Projection3d strapPrj=(Projection3d)outputs[outputName+"STRAP"];
             strapPrj.Transform(matrix);
          }
-                if (wbaHole.Gap1 == 0.000001 )
+                if (wbaHole.Gap1 <= 0.000001 )
                 {
                  
                
@@ -160,7 +160,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                             else
                             {
                                 shapeHelper = new SymbolGeometryHelper();
-                                shapeHelper.ActivePosition = new Position(-(wbaHole.Gap1 / 2 + wbaHole.Thickness1), -wbaHole.Offset2, -wbaHole.Height1);
+                                shapeHelper.ActivePosition = new Position(-(wbaHole.Gap1 / 2 + wbaHole.Thickness1), -wbaHole.Offset2, -wbaHole.Height1 + wbaHole.Thickness2);
                                 trans = new Matrix4X4();
                                 trans.Rotate(3 * Math.PI / 2.0, new Vector(0, 0, 1));
 
@@ -170,7 +170,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                                 outputs.Add(outputName + "SIDE1", sidePrj1);
 
                                 shapeHelper = new SymbolGeometryHelper();
-                                shapeHelper.ActivePosition = new Position(wbaHole.Gap1 / 2, -wbaHole.Offset2, -wbaHole.Height1);
+                                shapeHelper.ActivePosition = new Position(wbaHole.Gap1 / 2, -wbaHole.Offset2, -wbaHole.Height1 + wbaHole.Thickness2);
                                 trans = new Matrix4X4();
                                 trans.Rotate(3 * Math.PI / 2.0, new Vector(0, 0, 1));
 
