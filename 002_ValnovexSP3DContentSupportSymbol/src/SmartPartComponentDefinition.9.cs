@@ -758,12 +758,13 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                       curveElements.Add(leftExtensionEnd);
 
                       // The left half of the split top is projected here from the curves collected
-                      // so far. curveElements is not cleared, so the right half's curves are added
-                      // to the same collection and the main output again includes the left curves.
+                      // so far. A new collection is then started, so the main output holds only the
+                      // right half's curves.
                       ComplexString3d leftStrap = new ComplexString3d(curveElements);
                       Vector leftProjectVector = new Vector(1, 0, 0);
                       Projection3d leftProjection = new Projection3d(leftStrap, leftProjectVector, Strap_Width, true);
                       Outputs.Add(outputName + "Left", leftProjection);
+                      curveElements = new System.Collections.ObjectModel.Collection<ICurve>();
 
 
                       oHelper = new SymbolGeometryHelper();
