@@ -99,8 +99,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                         "Width1 or Width2 must be a positive number"));
 
                 // The rows are turned into text here, before the switch. Offsets corrected later
-                // inside the switch change BoltRow1.Offset and BoltRow2.Offset but never reach
-                // these strings.
+                // inside the switch change BoltRow1.Offset and BoltRow2.Offset and are written
+                // back into these strings.
                 rowStr[0] = pipeClamp.BoltRow1.Offset.ToString();
                 rowStr[1] = pipeClamp.BoltRow1.MultiQty.ToString();
                 rowStr[2] = pipeClamp.BoltRow1.MultiLocateBy.ToString();
@@ -139,6 +139,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                             // The default offset is the clamp's outer radius. For example,
                             // Diameter1 0.2 and Thickness1 0.01 give 0.1 + 0.01 = 0.11.
                             pipeClamp.BoltRow1.Offset = pipeClamp.Diameter1 / 2 + pipeClamp.Thickness1;
+                            rowStr[0] = pipeClamp.BoltRow1.Offset.ToString();
                         }
 
                         AddClamp(
@@ -181,6 +182,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                                 113, 
                                 "Offset1 must be greater then 0.  Using the outside diameter of the pipe clamp"));
                             pipeClamp.BoltRow1.Offset = pipeClamp.Diameter1 / 2 + pipeClamp.Thickness1;
+                            rowStr[0] = pipeClamp.BoltRow1.Offset.ToString();
                         }
 
                         // The rotation is a quarter turn plus Angle3 converted back to radians.
@@ -219,7 +221,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                             pipeClamp.Width1, 
                             pipeClamp.Height1, pipeClamp.Height2, 
                             pipeClamp.Dim1, pipeClamp.Dim2, 
-                            outputs, outputName, Math.PI / 2 + newAngle2, 
+                            outputs, outputName, rotAngle, 
                             false, true, true);
                         break;
                     case 3:
@@ -263,7 +265,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                             pipeClamp.Height1, pipeClamp.Height2, 
                             pipeClamp.Dim1, pipeClamp.Dim2, 
                             outputs, outputName, 
-                            Math.PI / 2 + newAngle2, false, true, true);
+                            rotAngle, false, true, true);
                         break;
                     case 4:
                         // The order matters. Width3 is first limited to Height1 + Height2, and
@@ -323,6 +325,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                                 113, 
                                 "Offset1 must be greater then 0.  Using the outside diameter of the pipe clamp"));
                             pipeClamp.BoltRow1.Offset = pipeClamp.Diameter1 / 2 + pipeClamp.BoltRow1.Offset;
+                            rowStr[0] = pipeClamp.BoltRow1.Offset.ToString();
                         }
                         if (pipeClamp.BoltRow2.Offset > -0.000001 && pipeClamp.BoltRow2.Offset <= 0.000001)
                         {
@@ -330,6 +333,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                                 116, 
                                 "Offset2S must be greater then 0.  Using the outside diameter of the pipe clamp"));
                             pipeClamp.BoltRow2.Offset = pipeClamp.Diameter1 / 2 + pipeClamp.BoltRow2.Offset;
+                            rowStr[4] = pipeClamp.BoltRow2.Offset.ToString();
                         }
 
                         // Layouts 5 and 6 pass true as the last argument to AddClamp, AddBoltRows,
@@ -449,7 +453,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                         if (newAngle2 == 0.0)
                             rotAngle = -Math.PI / 2;
                         else
-                            rotAngle = -newAngle2;
+                            rotAngle = -(newAngle2 * Math.PI / 180);
 
                         AddClamp(
                             pipeClamp.Diameter1, pipeClamp.Thickness1, pipeClamp.Width1, pipeClamp.Width2, 
