@@ -383,9 +383,9 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 					}
 					//Plate left
 					BeamGeomHelper = new SymbolGeometryHelper();
-					// The plate base is set at height minus extensionGap, where height has already
-					// had the gap deducted once when hasExtension is true.
-					BeamGeomHelper.ActivePosition = new Position(-extensionOffset2, extensionPlateAxialPosition, height - extensionGap);
+					// The plate base is set at height, where height has already had the gap
+					// deducted once when hasExtension is true.
+					BeamGeomHelper.ActivePosition = new Position(-extensionOffset2 - (extensionPlateThickness / 2), extensionPlateAxialPosition, height);
 					BeamGeomHelper.SetOrientation(new Vector(1, 0, 0), new Vector(0, 1, 0));
 					Projection3d extPlate2 = BeamGeomHelper.CreateBox(null, extensionPlateThickness, extensionPlateLength, extensionPlateHeight);
 					Matrix4X4 matrix2 = new Matrix4X4();
@@ -395,7 +395,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 					outputs.Add(outputName + "ExtPlate 1", extPlate2);
 					//Plate right
 					BeamGeomHelper = new SymbolGeometryHelper();
-					BeamGeomHelper.ActivePosition = new Position(extensionOffset2, extensionPlateAxialPosition, height - extensionGap);
+					BeamGeomHelper.ActivePosition = new Position(extensionOffset2 - (extensionPlateThickness / 2), extensionPlateAxialPosition, height);
 					BeamGeomHelper.SetOrientation(new Vector(1, 0, 0), new Vector(0, 1, 0));
 					Projection3d extPlate1 = BeamGeomHelper.CreateBox(null, extensionPlateThickness, extensionPlateLength, extensionPlateHeight);
 					matrix2 = new Matrix4X4();
