@@ -57,7 +57,7 @@ Public Module Cad
     ''' Makes the configured editor a script that copies the file it is shown to sViewed.
     ''' </summary>
     Public Sub UseCopyingEditor(ByVal sConfig As String, ByVal sViewed As String)
-        File.WriteAllText(Path.Combine(sConfig, "view.sh"), "#!/bin/sh" & vbLf & "cp ""$1"" """ & sViewed & """" & vbLf)
+        File.WriteAllText(Path.Combine(sConfig, "view.sh"), "#!/bin/sh" & vbLf & "cp ""$1"" """ & sViewed & ".part"" && mv """ & sViewed & ".part"" """ & sViewed & """" & vbLf)
         gParameters.Editor = "sh " & Path.Combine(sConfig, "view.sh")
     End Sub
 
