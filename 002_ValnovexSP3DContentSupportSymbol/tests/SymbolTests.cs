@@ -14,6 +14,12 @@ namespace Valnovex.SP3D.Content.Support.Symbols.Tests
             Assert.Equal(x, p.X, 6); Assert.Equal(y, p.Y, 6); Assert.Equal(z, p.Z, 6);
         }
 
+        private static double Middle(object geometry, Func<Position, double> along)
+        {
+            var values = ((Geometry3d)geometry).Points.Select(along).ToList();
+            return (values.Min() + values.Max()) / 2;
+        }
+
         [Fact]
         public void GripClamp_PlacesHoleBelowTheTopAndBuildsRodsAndPlates()
         {
@@ -108,6 +114,19 @@ namespace Valnovex.SP3D.Content.Support.Symbols.Tests
         }
 
         [Fact]
+        public void VariableTypeB_CrossPiecesOfTheColumnsCentreFittingStraddleItsMiddle()
+        {
+            var placed = new Placed("Spring-VarB");
+            var rod = new Valnovex.SP3D.ReferenceData.Middle.Services.CatalogBaseHelper().GetPart("Rod-16");
+            rod.AddProperty("IJUAhsRodCenterType", "RodCenterType", new PropertyValueCodelist(4));
+            rod.AddProperty("IJUAhsDiameter1", "Diameter1", new PropertyValueDouble(0.04));
+            var outputs = placed.Run(new VariableTypeB());
+
+            Func<string, double> midZ = name => Middle(outputs[name], p => p.Z);
+            Assert.Equal(midZ("ColumnROD"), (midZ("ColumnCenterType1") + midZ("ColumnCenterType2")) / 2, 6);
+        }
+
+        [Fact]
         public void VariableTypeB_WithoutSpringRate_StopsWithItsError()
         {
             var placed = new Placed("Spring-VarB");
@@ -127,6 +146,20 @@ namespace Valnovex.SP3D.Content.Support.Symbols.Tests
 
             AssertAt(Placed.Port(outputs, "Pin").Origin, 0, 0, 0.2);
             Assert.True(outputs.ContainsKey("YokeClampPinCylinder"));
+        }
+
+        [Fact]
+        public void YokeClamp_PutsItsPadsWhereItsUBoltNutsAre()
+        {
+            var placed = new Placed("YokeClamp-150");
+            placed.Part.AddProperty("IJUAhsYokeClamp", "Multi1Qty", new PropertyValueDouble(1));
+            placed.Part.AddProperty("IJUAhsYokeClamp", "Multi1LocateBy", new PropertyValueDouble(1));
+            var outputs = placed.Run(new YokeClamp());
+
+            // The pads run Length1 along X from the U-bolt position, where the nuts are centred.
+            Assert.Equal(0, Middle(outputs["YokeClampNut1_0"], p => p.X), 6);
+            Assert.Equal(0, ((Geometry3d)outputs["YokeClampBlock1_0"]).Points.Min(p => p.X), 6);
+            Assert.Equal(0, ((Geometry3d)outputs["YokeClampBlock2_0"]).Points.Min(p => p.X), 6);
         }
 
         [Fact]
