@@ -16,8 +16,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
         /// </summary>
         public SmartPartComponentDefinition.DummyLegShapeInputs LoadDummyLegShapeDataByQuery(string refShapeName)
         {
-            SmartPartComponentDefinition.DummyLegShapeInputs inputs_1;
-            inputs_1 = default(SmartPartComponentDefinition.DummyLegShapeInputs);
+            SmartPartComponentDefinition.DummyLegShapeInputs dummyLegShape;
+            dummyLegShape = default(SmartPartComponentDefinition.DummyLegShapeInputs);
             // Fields wrapped in their own try fall back to 0 when they are missing. Reads without
             // a guard (shape, width, cpoint, section strings, diameter, plate shape, bolts,
             // locate-by) abort the rest of the load, so any fields not yet read keep their default
@@ -26,157 +26,157 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             {
                 if (!(refShapeName == "") && !(refShapeName == "No Value"))
                 {
-                    Catalog catalog_1 = MiddleServiceProvider.SiteMgr.ActiveSite.ActivePlant.PlantCatalog;
-                    BusinessObject bo_1 = (BusinessObject)((SP3DConnection)catalog_1).GetNamedObject(refShapeName);
-                    inputs_1.dummyShape = ((PropertyValueCodelist)bo_1.GetPropertyValue("IJUAhsDummyShape", "DummyShape")).PropValue;
+                    Catalog catalog = MiddleServiceProvider.SiteMgr.ActiveSite.ActivePlant.PlantCatalog;
+                    BusinessObject shapePart = catalog.GetNamedObject(refShapeName);
+                    dummyLegShape.dummyShape = ((PropertyValueCodelist)shapePart.GetPropertyValue("IJUAhsDummyShape", "DummyShape")).PropValue;
                     try
                     {
-                        inputs_1.dummyHeight = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsDummyHeight", "DummyHeight")).PropValue.Value;
+                        dummyLegShape.dummyHeight = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsDummyHeight", "DummyHeight")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.dummyHeight = 0d;
+                        dummyLegShape.dummyHeight = 0d;
                     }
-                    inputs_1.dummyWidth = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsDummyWidth", "DummyWidth")).PropValue.Value;
+                    dummyLegShape.dummyWidth = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsDummyWidth", "DummyWidth")).PropValue.Value;
                     try
                     {
-                        inputs_1.dummyDepth = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsDummyDepth", "DummyDepth")).PropValue.Value;
+                        dummyLegShape.dummyDepth = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsDummyDepth", "DummyDepth")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.dummyDepth = 0d;
+                        dummyLegShape.dummyDepth = 0d;
                     }
-                    inputs_1.steelCpoint = ((PropertyValueCodelist)bo_1.GetPropertyValue("IJUAhsSteelCPoint", "SteelCpoint")).PropValue;
+                    dummyLegShape.steelCpoint = ((PropertyValueCodelist)shapePart.GetPropertyValue("IJUAhsSteelCPoint", "SteelCpoint")).PropValue;
                     try
                     {
-                        inputs_1.steelAngle = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhssteelAngle", "SteelAngle")).PropValue.Value;
+                        dummyLegShape.steelAngle = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhssteelAngle", "SteelAngle")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.steelAngle = 0d;
+                        dummyLegShape.steelAngle = 0d;
                     }
-                    inputs_1.steelStandard = ((PropertyValueString)bo_1.GetPropertyValue("IJUAhsSteelSection", "SteelStandard")).PropValue;
+                    dummyLegShape.steelStandard = ((PropertyValueString)shapePart.GetPropertyValue("IJUAhsSteelSection", "SteelStandard")).PropValue;
 
                     // A null section string is replaced with "", so callers can compare it to ""
                     // without a null check.
-                    if (((object)inputs_1.steelStandard) == null)
+                    if (dummyLegShape.steelStandard == null)
                     {
-                        inputs_1.steelStandard = "";
+                        dummyLegShape.steelStandard = "";
                     }
-                    inputs_1.steelType = ((PropertyValueString)bo_1.GetPropertyValue("IJUAhsSteelSection", "SteelType")).PropValue;
-                    if (((object)inputs_1.steelType) == null)
-                        inputs_1.steelType = "";
-                    inputs_1.steelName = ((PropertyValueString)bo_1.GetPropertyValue("IJUAhsSteelSection", "SteelName")).PropValue;
-                    if (((object)inputs_1.steelName) == null)
+                    dummyLegShape.steelType = ((PropertyValueString)shapePart.GetPropertyValue("IJUAhsSteelSection", "SteelType")).PropValue;
+                    if (dummyLegShape.steelType == null)
+                        dummyLegShape.steelType = "";
+                    dummyLegShape.steelName = ((PropertyValueString)shapePart.GetPropertyValue("IJUAhsSteelSection", "SteelName")).PropValue;
+                    if (dummyLegShape.steelName == null)
                     {
-                        inputs_1.steelName = "";
+                        dummyLegShape.steelName = "";
                     }
-                    inputs_1.diameter = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsDummyDia", "Diameter")).PropValue.Value;
-                    inputs_1.plateShape = ((PropertyValueString)bo_1.GetPropertyValue("IJUAhsDummyPlate", "PlateShape")).PropValue;
-                    if (((object)inputs_1.plateShape) == null)
+                    dummyLegShape.diameter = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsDummyDia", "Diameter")).PropValue.Value;
+                    dummyLegShape.plateShape = ((PropertyValueString)shapePart.GetPropertyValue("IJUAhsDummyPlate", "PlateShape")).PropValue;
+                    if (dummyLegShape.plateShape == null)
                     {
-                        inputs_1.plateShape = "";
+                        dummyLegShape.plateShape = "";
                     }
-                    inputs_1.includeBolts = ((PropertyValueCodelist)bo_1.GetPropertyValue("IJUAhsIncludeBolts", "IncludeBolts")).PropValue;
+                    dummyLegShape.includeBolts = ((PropertyValueCodelist)shapePart.GetPropertyValue("IJUAhsIncludeBolts", "IncludeBolts")).PropValue;
                     try
                     {
-                        inputs_1.pinDia = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsPin1", "Pin1Diameter")).PropValue.Value;
+                        dummyLegShape.pinDia = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsPin1", "Pin1Diameter")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.pinDia = 0d;
+                        dummyLegShape.pinDia = 0d;
                     }
                     try
                     {
-                        inputs_1.pinLen = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsPin1", "Pin1Length")).PropValue.Value;
+                        dummyLegShape.pinLen = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsPin1", "Pin1Length")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.pinLen = 0d;
+                        dummyLegShape.pinLen = 0d;
                     }
                     try
                     {
-                        inputs_1.BoltRow1.Offset = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsOffset1", "Offset1")).PropValue.Value;
+                        dummyLegShape.BoltRow1.Offset = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsOffset1", "Offset1")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.BoltRow1.Offset = 0d;
+                        dummyLegShape.BoltRow1.Offset = 0d;
                     }
                     try
                     {
-                        inputs_1.BoltRow1.MultiQty = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsMulti1", "Multi1Qty")).PropValue.Value;
+                        dummyLegShape.BoltRow1.MultiQty = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsMulti1", "Multi1Qty")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.BoltRow1.MultiQty = 0d;
+                        dummyLegShape.BoltRow1.MultiQty = 0d;
                     }
-                    inputs_1.BoltRow1.MultiLocateBy = ((PropertyValueCodelist)bo_1.GetPropertyValue("IJUAhsMulti1", "Multi1LocateBy")).PropValue;
+                    dummyLegShape.BoltRow1.MultiLocateBy = ((PropertyValueCodelist)shapePart.GetPropertyValue("IJUAhsMulti1", "Multi1LocateBy")).PropValue;
                     try
                     {
-                        inputs_1.BoltRow1.MultiLocation = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsMulti1", "Multi1Location")).PropValue.Value;
+                        dummyLegShape.BoltRow1.MultiLocation = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsMulti1", "Multi1Location")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.BoltRow1.MultiLocation = 0d;
+                        dummyLegShape.BoltRow1.MultiLocation = 0d;
                     }
                 }
             }
             catch
             {
                 // Only sets a message when none is set yet, so an earlier to-do message is kept.
-                if (((object)base.ToDoListMessage) == null)
+                if (base.ToDoListMessage == null)
                 {
-                    base.ToDoListMessage = new ToDoListMessage((ToDoMessageTypes)ToDoMessageTypes.Inf, SmartPartLocalizer.GetString(344, "Error in LoadDummyLegShapeDataByQuery"));
+                    base.ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.Inf, SmartPartLocalizer.GetString(344, "Error in LoadDummyLegShapeDataByQuery"));
                 }
 
             }
-            return inputs_1;
+            return dummyLegShape;
         }
         public SmartPartComponentDefinition.StanchionShapeInputs LoadStanchShapeDataByQuery(string refShapeName)
         {
-            SmartPartComponentDefinition.StanchionShapeInputs inputs_1;
-            inputs_1 = default(SmartPartComponentDefinition.StanchionShapeInputs);
+            SmartPartComponentDefinition.StanchionShapeInputs stanchionShape;
+            stanchionShape = default(SmartPartComponentDefinition.StanchionShapeInputs);
             try
             {
                 // Empty, "No Value" and null names all go to the else branch and never reach the
                 // catalog.
-                if (!(refShapeName == "") && !(refShapeName == "No Value") && ((object)refShapeName) != null)
+                if (!(refShapeName == "") && !(refShapeName == "No Value") && refShapeName != null)
                 {
-                    Catalog catalog_1 = MiddleServiceProvider.SiteMgr.ActiveSite.ActivePlant.PlantCatalog;
-                    BusinessObject bo_1 = (BusinessObject)((SP3DConnection)catalog_1).GetNamedObject(refShapeName);
-                    inputs_1.stanShape = ((PropertyValueCodelist)bo_1.GetPropertyValue("IJUAhsStanShape", "StanShape")).PropValue;
+                    Catalog catalog = MiddleServiceProvider.SiteMgr.ActiveSite.ActivePlant.PlantCatalog;
+                    BusinessObject shapePart = catalog.GetNamedObject(refShapeName);
+                    stanchionShape.stanShape = ((PropertyValueCodelist)shapePart.GetPropertyValue("IJUAhsStanShape", "StanShape")).PropValue;
                     try
                     {
-                        inputs_1.stanHeight = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsStanHeight", "StanHeight")).PropValue.Value;
+                        stanchionShape.stanHeight = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsStanHeight", "StanHeight")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.stanHeight = 0d;
+                        stanchionShape.stanHeight = 0d;
                     }
                     try
                     {
-                        inputs_1.stanWidth = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsStanWidth", "StanWidth")).PropValue.Value;
+                        stanchionShape.stanWidth = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsStanWidth", "StanWidth")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.stanWidth = 0d;
+                        stanchionShape.stanWidth = 0d;
                     }
                     try
                     {
-                        inputs_1.stanDepth = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsStanDepth", "StanDepth")).PropValue.Value;
+                        stanchionShape.stanDepth = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsStanDepth", "StanDepth")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.stanDepth = 0d;
+                        stanchionShape.stanDepth = 0d;
                     }
-                    inputs_1.steelCpoint = ((PropertyValueCodelist)bo_1.GetPropertyValue("IJUAhsSteelCPoint", "SteelCpoint")).PropValue;
+                    stanchionShape.steelCpoint = ((PropertyValueCodelist)shapePart.GetPropertyValue("IJUAhsSteelCPoint", "SteelCpoint")).PropValue;
                     try
                     {
-                        inputs_1.steelAngle = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhssteelAngle", "SteelAngle")).PropValue.Value;
+                        stanchionShape.steelAngle = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhssteelAngle", "SteelAngle")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.steelAngle = 0d;
+                        stanchionShape.steelAngle = 0d;
 
                     }
                     // The section strings are each guarded separately, so a missing section
@@ -184,106 +184,106 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     try
                     {
                         // Unlike steelName, a null read here is left as null.
-                        inputs_1.steelStandard = ((PropertyValueString)bo_1.GetPropertyValue("IJUAhsSteelSection", "SteelStandard")).PropValue;
+                        stanchionShape.steelStandard = ((PropertyValueString)shapePart.GetPropertyValue("IJUAhsSteelSection", "SteelStandard")).PropValue;
                     }
                     catch
                     {
-                        inputs_1.steelStandard = "";
+                        stanchionShape.steelStandard = "";
                     }
                     try
                     {
-                        inputs_1.steelName = ((PropertyValueString)bo_1.GetPropertyValue("IJUAhsSteelSection", "SteelName")).PropValue;
-                        if (((object)inputs_1.steelName) == null)
+                        stanchionShape.steelName = ((PropertyValueString)shapePart.GetPropertyValue("IJUAhsSteelSection", "SteelName")).PropValue;
+                        if (stanchionShape.steelName == null)
                         {
-                            inputs_1.steelName = "";
+                            stanchionShape.steelName = "";
                         }
                     }
                     catch
                     {
-                        inputs_1.steelName = "";
+                        stanchionShape.steelName = "";
                     }
                     try
                     {
-                        inputs_1.steelType = ((PropertyValueString)bo_1.GetPropertyValue("IJUAhsSteelSection", "SteelType")).PropValue;
+                        stanchionShape.steelType = ((PropertyValueString)shapePart.GetPropertyValue("IJUAhsSteelSection", "SteelType")).PropValue;
                     }
                     catch
                     {
-                        inputs_1.steelType = "";
+                        stanchionShape.steelType = "";
                     }
-                    inputs_1.plate1Shape = ((PropertyValueString)bo_1.GetPropertyValue("IJUAhsStanPlate1", "Plate1Shape")).PropValue;
-                    if (((object)inputs_1.plate1Shape) == null)
+                    stanchionShape.plate1Shape = ((PropertyValueString)shapePart.GetPropertyValue("IJUAhsStanPlate1", "Plate1Shape")).PropValue;
+                    if (stanchionShape.plate1Shape == null)
                     {
-                        inputs_1.plate1Shape = "";
+                        stanchionShape.plate1Shape = "";
                     }
-                    inputs_1.plate2Shape = ((PropertyValueString)bo_1.GetPropertyValue("IJUAhsStanPlate2", "Plate2Shape")).PropValue;
-                    if (((object)inputs_1.plate2Shape) == null)
+                    stanchionShape.plate2Shape = ((PropertyValueString)shapePart.GetPropertyValue("IJUAhsStanPlate2", "Plate2Shape")).PropValue;
+                    if (stanchionShape.plate2Shape == null)
                     {
-                        inputs_1.plate2Shape = "";
+                        stanchionShape.plate2Shape = "";
                     }
-                    inputs_1.includeBolts = ((PropertyValueCodelist)bo_1.GetPropertyValue("IJUAhsIncludeBolts", "IncludeBolts")).PropValue;
+                    stanchionShape.includeBolts = ((PropertyValueCodelist)shapePart.GetPropertyValue("IJUAhsIncludeBolts", "IncludeBolts")).PropValue;
                     try
                     {
-                        inputs_1.pinDia = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsPin1", "Pin1Diameter")).PropValue.Value;
+                        stanchionShape.pinDia = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsPin1", "Pin1Diameter")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.pinDia = 0d;
-                    }
-                    try
-                    {
-                        inputs_1.pinLen = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsPin1", "Pin1Length")).PropValue.Value;
-                    }
-                    catch
-                    {
-                        inputs_1.pinLen = 0d;
+                        stanchionShape.pinDia = 0d;
                     }
                     try
                     {
-                        inputs_1.BoltRow1.Offset = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsOffset1", "Offset1")).PropValue.Value;
+                        stanchionShape.pinLen = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsPin1", "Pin1Length")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.BoltRow1.Offset = 0d;
+                        stanchionShape.pinLen = 0d;
                     }
                     try
                     {
-                        inputs_1.BoltRow1.MultiQty = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsMulti1", "Multi1Qty")).PropValue.Value;
+                        stanchionShape.BoltRow1.Offset = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsOffset1", "Offset1")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.BoltRow1.MultiQty = 0d;
+                        stanchionShape.BoltRow1.Offset = 0d;
                     }
-                    inputs_1.BoltRow1.MultiLocateBy = ((PropertyValueCodelist)bo_1.GetPropertyValue("IJUAhsMulti1", "Multi1LocateBy")).PropValue;
                     try
                     {
-                        inputs_1.BoltRow1.MultiLocation = (double)((PropertyValueDouble)bo_1.GetPropertyValue("IJUAhsMulti1", "Multi1Location")).PropValue.Value;
+                        stanchionShape.BoltRow1.MultiQty = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsMulti1", "Multi1Qty")).PropValue.Value;
                     }
                     catch
                     {
-                        inputs_1.BoltRow1.MultiLocation = 0d;
+                        stanchionShape.BoltRow1.MultiQty = 0d;
+                    }
+                    stanchionShape.BoltRow1.MultiLocateBy = ((PropertyValueCodelist)shapePart.GetPropertyValue("IJUAhsMulti1", "Multi1LocateBy")).PropValue;
+                    try
+                    {
+                        stanchionShape.BoltRow1.MultiLocation = ((PropertyValueDouble)shapePart.GetPropertyValue("IJUAhsMulti1", "Multi1Location")).PropValue.Value;
+                    }
+                    catch
+                    {
+                        stanchionShape.BoltRow1.MultiLocation = 0d;
                     }
                 }
                 else
                 {
                     // Gives the string fields "" rather than null when no shape is named, so
                     // comparisons against "" work in callers.
-                    inputs_1.plate1Shape = "";
-                    inputs_1.plate2Shape = "";
-                    inputs_1.steelName = "";
-                    inputs_1.steelType = "";
-                    inputs_1.steelStandard = "";
+                    stanchionShape.plate1Shape = "";
+                    stanchionShape.plate2Shape = "";
+                    stanchionShape.steelName = "";
+                    stanchionShape.steelType = "";
+                    stanchionShape.steelStandard = "";
                 }
             }
             catch
             {
                 // Keeps any earlier to-do message. Only the first failure is reported.
-                if (((object)base.ToDoListMessage) == null)
+                if (base.ToDoListMessage == null)
                 {
-                    base.ToDoListMessage = new ToDoListMessage((ToDoMessageTypes)ToDoMessageTypes.Inf, SmartPartLocalizer.GetString(343, "Error in LoadStanchShapeDataByQuery"));
+                    base.ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.Inf, SmartPartLocalizer.GetString(343, "Error in LoadStanchShapeDataByQuery"));
                 }
 
             }
-            return inputs_1;
+            return stanchionShape;
         }
         public void AddPlateShapeWithBolts(SmartPartComponentDefinition.PlateInputs plate1, Matrix4X4 matrix, OutputDictionary outputs, string outputName, double qty = 0d, double width = 0d, double locateBy = 1d, double distance = 0d, double pinDiameter = 0d, double pinLength = 0d, double offset = 0d, double angle1 = 0d, double row = 1d, double rotAngle = 1d, bool isRiser = false, double zOffset = 0d)
         {
@@ -292,11 +292,11 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 // The plate is first moved so its centre sits at the origin. For example, width1
                 // 200 and length1 100 give a shift of (-100, -50, 0). Only after that is the
                 // caller's matrix applied, so the matrix places the plate by its centre.
-                Matrix4X4 matrix_1 = new Matrix4X4();
-                matrix_1.Translate(new Vector(-plate1.width1 / 2d, -plate1.length1 / 2d, 0d));
-                AddPlate(plate1, matrix_1, outputs, outputName + "Plate1Shape");
-                Projection3d projection3d_1 = (Projection3d)outputs[outputName + "Plate1Shape"];
-                ((Geometry3d)projection3d_1).Transform(matrix);
+                Matrix4X4 centring = new Matrix4X4();
+                centring.Translate(new Vector(-plate1.width1 / 2d, -plate1.length1 / 2d, 0d));
+                AddPlate(plate1, centring, outputs, outputName + "Plate1Shape");
+                Projection3d plate = (Projection3d)outputs[outputName + "Plate1Shape"];
+                plate.Transform(matrix);
                 // With qty 0 only the plate is drawn and no bolt outputs are created.
                 if (qty == 0d)
                 {
@@ -310,21 +310,21 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 // example, outputName "P" with qty 3 looks up "PLeftBotBolt10", "PLeftBotBolt11"
                 // and "PLeftBotBolt12". A fractional qty such as 2.5 runs the loop for 1 and 2
                 // only.
-                for (int num_2 = 1; num_2 <= qty; num_2++)
+                for (int boltNumber = 1; boltNumber <= qty; boltNumber++)
                 {
                     // The bolts are moved by the same matrix as the plate after they are created,
                     // so the rows stay placed relative to the plate.
-                    Projection3d projection3d_2 = (Projection3d)outputs[outputName + "LeftBotBolt" + System.Convert.ToString(1) + System.Convert.ToString(num_2 - 1)];
-                    ((Geometry3d)projection3d_2).Transform(matrix);
-                    Projection3d projection3d_3 = (Projection3d)outputs[outputName + "RightBotBolt" + System.Convert.ToString(1) + System.Convert.ToString(num_2 - 1)];
-                    ((Geometry3d)projection3d_3).Transform(matrix);
+                    Projection3d leftBolt = (Projection3d)outputs[outputName + "LeftBotBolt" + System.Convert.ToString(1) + System.Convert.ToString(boltNumber - 1)];
+                    leftBolt.Transform(matrix);
+                    Projection3d rightBolt = (Projection3d)outputs[outputName + "RightBotBolt" + System.Convert.ToString(1) + System.Convert.ToString(boltNumber - 1)];
+                    rightBolt.Transform(matrix);
                 }
             }
             catch
             {
-                if (((object)base.ToDoListMessage) == null)
+                if (base.ToDoListMessage == null)
                 {
-                    base.ToDoListMessage = new ToDoListMessage((ToDoMessageTypes)ToDoMessageTypes.Inf, SmartPartLocalizer.GetString(343, "Error in AddPlateShapeWithBolts"));
+                    base.ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.Inf, SmartPartLocalizer.GetString(343, "Error in AddPlateShapeWithBolts"));
                 }
 
             }
@@ -335,142 +335,133 @@ namespace Valnovex.SP3D.Content.Support.Symbols
         /// </summary>
         public ComplexString3d CreChamBoxLine(Position cp, double width, double depth, bool centerAxisUpward)
         {
-            Collection<ICurve> collection_1 = new Collection<ICurve>();
+            Collection<ICurve> edges = new Collection<ICurve>();
             try
             {
-                SymbolGeometryHelper symbolGeometryHelper_1 = new SymbolGeometryHelper();
-
                 // Slot 0 is not used. Corners sit at indexes 1 to 4 in order around the rectangle.
-                Position[] position_1 = new Position[5];
+                Position[] corners = new Position[5];
 
-                position_1[1] = new Position(cp.X - width / 2d, cp.Y + depth / 2d, cp.Z);
-                position_1[2] = new Position(cp.X + width / 2d, cp.Y + depth / 2d, cp.Z);
-                position_1[3] = new Position(cp.X + width / 2d, cp.Y - depth / 2d, cp.Z);
-                position_1[4] = new Position(cp.X - width / 2d, cp.Y - depth / 2d, cp.Z);
-                collection_1.Add(new Line3d(position_1[1], position_1[2]));
-                collection_1.Add(new Line3d(position_1[2], position_1[3]));
-                collection_1.Add(new Line3d(position_1[3], position_1[4]));
+                corners[1] = new Position(cp.X - width / 2d, cp.Y + depth / 2d, cp.Z);
+                corners[2] = new Position(cp.X + width / 2d, cp.Y + depth / 2d, cp.Z);
+                corners[3] = new Position(cp.X + width / 2d, cp.Y - depth / 2d, cp.Z);
+                corners[4] = new Position(cp.X - width / 2d, cp.Y - depth / 2d, cp.Z);
+                edges.Add(new Line3d(corners[1], corners[2]));
+                edges.Add(new Line3d(corners[2], corners[3]));
+                edges.Add(new Line3d(corners[3], corners[4]));
                 // The last edge returns to the first corner, which closes the loop.
-                collection_1.Add(new Line3d(position_1[4], position_1[1]));
+                edges.Add(new Line3d(corners[4], corners[1]));
 
             }
             catch
             {
-                if (((object)base.ToDoListMessage) == null)
+                if (base.ToDoListMessage == null)
                 {
-                    base.ToDoListMessage = new ToDoListMessage((ToDoMessageTypes)ToDoMessageTypes.Inf, SmartPartLocalizer.GetString(353, "Error in CreChamBoxLine"));
+                    base.ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.Inf, SmartPartLocalizer.GetString(353, "Error in CreChamBoxLine"));
                 }
 
             }
             // Built outside the try, so after a failure the string holds only the lines added
             // before the error.
-            ComplexString3d complexString3d_2 = new ComplexString3d(collection_1);
-            return complexString3d_2;
+            return new ComplexString3d(edges);
         }
         public void DrawStandardSection(string sectionStandard, string sectionType, string sectionName, double length, double angle, long cardinalPoint, OutputDictionary outputs, Matrix4X4 matrix, string outputName)
         {
             try
             {
-                CrossSectionServices crossSectionServices_1 = new CrossSectionServices();
-                CatalogStructHelper catalogStructHelper_1 = new CatalogStructHelper();
-                CrossSection crossSection_1 = catalogStructHelper_1.GetCrossSection(sectionStandard, sectionType, sectionName);
+                CrossSectionServices crossSectionServices = new CrossSectionServices();
+                CatalogStructHelper catalogStructHelper = new CatalogStructHelper();
+                CrossSection crossSection = catalogStructHelper.GetCrossSection(sectionStandard, sectionType, sectionName);
 
                 // The sweep axis runs along Y from +length/2 to -length/2, so the section is
                 // centred on the origin before the matrix is applied.
-                Line3d geometryCoAxis_1 = new Line3d(new Position(0d, length / 2d, 0d), new Position(0d, -length / 2d, 0d));
-                SweepOptions sweepOption_1 = (SweepOptions)SweepOptions.TranslateAndRotate;
-                Collection<ISurface> projectionSurfaces_1 = crossSectionServices_1.GetProjectionSurfacesFromCrossSection(crossSection_1, (ICurve)geometryCoAxis_1, (int)cardinalPoint, true, angle, sweepOption_1);
+                Line3d geometryCoAxis = new Line3d(new Position(0d, length / 2d, 0d), new Position(0d, -length / 2d, 0d));
+                SweepOptions sweepOption = SweepOptions.TranslateAndRotate;
+                Collection<ISurface> projectionSurfaces = crossSectionServices.GetProjectionSurfacesFromCrossSection(crossSection, geometryCoAxis, (int)cardinalPoint, true, angle, sweepOption);
                 // Surfaces are named with a 1-based suffix: "SecComp1", "SecComp2", and so on.
-                for (int num_1 = 1; !(num_1 > projectionSurfaces_1.Count); num_1 += 1)
+                for (int surfaceNumber = 1; !(surfaceNumber > projectionSurfaces.Count); surfaceNumber += 1)
                 {
-                    Geometry3d geometry3d_1 = (Geometry3d)projectionSurfaces_1[num_1 - 1];
-                    geometry3d_1.Transform(matrix);
-                    outputs.Add(outputName + "SecComp" + num_1, geometry3d_1);
+                    Geometry3d surface = (Geometry3d)projectionSurfaces[surfaceNumber - 1];
+                    surface.Transform(matrix);
+                    outputs.Add(outputName + "SecComp" + surfaceNumber, surface);
                 }
             }
             catch
             {
                 // Unlike most helpers here, this replaces any existing to-do message.
-                base.ToDoListMessage = new ToDoListMessage((ToDoMessageTypes)ToDoMessageTypes.Inf, SmartPartLocalizer.GetString(324, "Error in DrawStandardSection"));
+                base.ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.Inf, SmartPartLocalizer.GetString(324, "Error in DrawStandardSection"));
             }
         }
         public void AddShoe(SmartPartComponentDefinition.ShoeInputs shoe, double gap, Matrix4X4 matrix, OutputDictionary outputs, double diameter = 0d, string outputName = "ShoeShape", string name = "None")
         {
             try
             {
-                bool flag_1;
-                bool flag_2;
-                SmartPartComponentDefinition.SteelMember steelMember_1;
-                steelMember_1 = default(SmartPartComponentDefinition.SteelMember);
-                double num_1 = 0d;
-                double num_2 = 0d;
-                double num_3 = 0d;
-                double num_4 = 0d;
-                double num_5 = 0d;
-                double num_6 = 0d;
-                double num_7 = 0d;
-                double num_8 = 0d;
-                double num_9 = 0d;
-                double num_10 = 0d;
-                double[] numArray_1 = new double[3];
-                // A Continous value of exactly 1 means continuous (flag_1 false). Every other
+                bool drawAsPlates;
+                bool hasSection;
+                SmartPartComponentDefinition.SteelMember section;
+                section = default(SmartPartComponentDefinition.SteelMember);
+                double width = 0d;
+                double legWidthOnTop = 0d;
+                double extensionPlateThickness = 0d;
+                double extensionGap = 0d;
+                double extensionPlateAxialPosition = 0d;
+                double webThickness = 0d;
+                double flangeThickness = 0d;
+                double turnAngle = 0d;
+                double legHeight = 0d;
+                // A Continous value of exactly 1 means continuous (drawAsPlates false). Every other
                 // value, including 0, is treated as not continuous.
                 if (shoe.Continous == 1d)
-                    flag_1 = false;
+                    drawAsPlates = false;
                 else
-                    flag_1 = true;
-                // flag_2 records whether a usable section was named. When it is true, the section
+                    drawAsPlates = true;
+                // hasSection records whether a usable section was named. When it is true, the section
                 // is looked up and its dimensions can replace the typed ones.
-                if ((shoe.SectionStandard != "") && (shoe.SectionName != "No Value") && (shoe.SectionName != "") && (shoe.SectionStandard != "No Value") && (shoe.SectionType != "") && (shoe.SectionType != "No Value") && ((((object)shoe.SectionStandard) != null) && (((object)shoe.SectionName) != null)))
+                if ((shoe.SectionStandard != "") && (shoe.SectionName != "No Value") && (shoe.SectionName != "") && (shoe.SectionStandard != "No Value") && (shoe.SectionType != "") && (shoe.SectionType != "No Value") && ((shoe.SectionStandard != null) && (shoe.SectionName != null)))
                 {
-                    flag_2 = true;
-                    steelMember_1 = GetSectionDataFromSection(shoe.SectionStandard, shoe.SectionType, shoe.SectionName);
+                    hasSection = true;
+                    section = GetSectionDataFromSection(shoe.SectionStandard, shoe.SectionType, shoe.SectionName);
                     if (shoe.ShoeType == 10d)
                     {
-                        num_1 = steelMember_1.flangeWidth;
-                        num_2 = steelMember_1.webDepth + steelMember_1.webThickness;
+                        width = section.flangeWidth;
                     }
                     else
                     {
-                        num_1 = shoe.ShoeWidth;
-                        num_2 = shoe.ShoeHeight;
+                        width = shoe.ShoeWidth;
                     }
                 }
                 else
                 {
-                    flag_2 = false;
-                    // Without a section, steelMember_1 is still the default struct, so type 10
-                    // gets width and height of 0 here.
+                    hasSection = false;
+                    // Without a section, the section is still the default struct, so type 10
+                    // gets a width of 0 here.
                     if (shoe.ShoeType == 10d)
                     {
-                        num_1 = steelMember_1.flangeWidth;
-                        num_2 = steelMember_1.webDepth + steelMember_1.webThickness;
+                        width = section.flangeWidth;
                     }
                     else
                     {
-                        num_1 = shoe.ShoeWidth;
-                        num_2 = shoe.ShoeHeight;
+                        width = shoe.ShoeWidth;
                     }
                 }
-                num_5 = shoe.TopPlateGap;
+                extensionGap = shoe.TopPlateGap;
                 // A non-continuous shoe always uses the typed thicknesses. A continuous shoe takes
                 // web and flange thickness from the section when one is available.
-                if (flag_1 == true)
+                if (drawAsPlates == true)
                 {
-                    num_7 = shoe.ShoeThickness1;
-                    num_8 = shoe.ShoeThickness2;
+                    webThickness = shoe.ShoeThickness1;
+                    flangeThickness = shoe.ShoeThickness2;
                 }
                 else
                 {
-                    if (flag_2 == true)
+                    if (hasSection == true)
                     {
-                        num_7 = steelMember_1.webThickness;
-                        num_8 = steelMember_1.flangeThickness;
+                        webThickness = section.webThickness;
+                        flangeThickness = section.flangeThickness;
                     }
                     else
                     {
-                        num_7 = shoe.ShoeThickness1;
-                        num_8 = shoe.ShoeThickness2;
+                        webThickness = shoe.ShoeThickness1;
+                        flangeThickness = shoe.ShoeThickness2;
                     }
                 }
                 if (shoe.HasExtension == true)
@@ -478,32 +469,32 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     // A nonzero typed top plate thickness always wins. Only a zero value on a
                     // continuous shoe falls back to the section web thickness.
                     if (!(shoe.TopPlateThickness == 0d))
-                        num_4 = shoe.TopPlateThickness;
+                        extensionPlateThickness = shoe.TopPlateThickness;
                     else
                     {
-                        if (flag_1 == false)
-                            num_4 = steelMember_1.webThickness;
+                        if (drawAsPlates == false)
+                            extensionPlateThickness = section.webThickness;
                         else
-                            num_4 = shoe.TopPlateThickness;
+                            extensionPlateThickness = shoe.TopPlateThickness;
                     }
-                    num_6 = shoe.ExtensionPlateAxialOffset;
+                    extensionPlateAxialPosition = shoe.ExtensionPlateAxialOffset;
                 }
                 // Records an error for a zero or negative height but still goes on to draw.
                 if (!(shoe.ShoeHeight > 0d))
                 {
-                    base.ToDoListMessage = new ToDoListMessage((ToDoMessageTypes)ToDoMessageTypes.Err, SmartPartLocalizer.GetString(267, "Height is required"));
+                    base.ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.Err, SmartPartLocalizer.GetString(267, "Height is required"));
                 }
 
                 // Works out the leg spacing from the measure-from mode. For example, with spacing
                 // 50: mode 1 gives 100. Mode 2 with width 300 and thickness1 10 gives 300 - (50 +
                 // 10) * 2 = 180. Any other mode gives 50.
-                double num_11;
+                double legSpacing;
                 if (shoe.ShoeSpacingFrm == 1d)
-                    num_11 = shoe.ShoeSpacing * 2d;
+                    legSpacing = shoe.ShoeSpacing * 2d;
                 else if (shoe.ShoeSpacingFrm == 2d)
-                    num_11 = shoe.ShoeWidth - (shoe.ShoeSpacing + shoe.ShoeThickness1) * 2d;
+                    legSpacing = shoe.ShoeWidth - (shoe.ShoeSpacing + shoe.ShoeThickness1) * 2d;
                 else
-                    num_11 = shoe.ShoeSpacing;
+                    legSpacing = shoe.ShoeSpacing;
                 // The shoe type picks the drawing routine. Type 0 and any value not listed draw
                 // nothing.
                 switch ((int)shoe.ShoeType)
@@ -512,74 +503,74 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                         break;
 
                     case 1:
-                        num_3 = GetLegWidthOnTop(shoe);
-                        num_10 = LegHeightToPipe(num_3, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
-                        DrawBeam_T(num_1, num_10, shoe.ShoeLength, num_8, num_7, flag_1, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, num_4, num_6, num_5, shoe.SlopeAngle, shoe.TopPlateOffset, diameter, shoe.HorizontalPlateLength, shoe.VerticalPlateLength);
+                        legWidthOnTop = GetLegWidthOnTop(shoe);
+                        legHeight = LegHeightToPipe(legWidthOnTop, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
+                        DrawBeam_T(width, legHeight, shoe.ShoeLength, flangeThickness, webThickness, drawAsPlates, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, extensionPlateThickness, extensionPlateAxialPosition, extensionGap, shoe.SlopeAngle, shoe.TopPlateOffset, diameter, shoe.HorizontalPlateLength, shoe.VerticalPlateLength);
                         break;
 
                     case 2:
-                        num_3 = GetLegWidthOnTop(shoe);
-                        num_10 = LegHeightToPipe(num_3, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
-                        DrawBeam_B2BL(num_1, num_10, shoe.ShoeLength, num_8, num_7, shoe.ShoeSpacing, flag_1, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, num_4, num_6, num_5, shoe.SlopeAngle, shoe.TopPlateOffset, shoe.HorizontalPlateLength, shoe.VerticalPlateLength);
+                        legWidthOnTop = GetLegWidthOnTop(shoe);
+                        legHeight = LegHeightToPipe(legWidthOnTop, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
+                        DrawBeam_B2BL(width, legHeight, shoe.ShoeLength, flangeThickness, webThickness, shoe.ShoeSpacing, drawAsPlates, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, extensionPlateThickness, extensionPlateAxialPosition, extensionGap, shoe.SlopeAngle, shoe.TopPlateOffset, shoe.HorizontalPlateLength, shoe.VerticalPlateLength);
                         break;
 
                     case 3:
-                        num_3 = GetLegWidthOnTop(shoe);
-                        num_10 = LegHeightToPipe(num_3, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
-                        DrawBeam_Cradle(num_1, num_10, shoe.ShoeLength, num_8, num_7, num_11, flag_1, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, num_4, num_6, num_5, shoe.SlopeAngle, shoe.TopPlateOffset, shoe.HorizontalPlateLength, shoe.VerticalPlateLength);
+                        legWidthOnTop = GetLegWidthOnTop(shoe);
+                        legHeight = LegHeightToPipe(legWidthOnTop, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
+                        DrawBeam_Cradle(width, legHeight, shoe.ShoeLength, flangeThickness, webThickness, legSpacing, drawAsPlates, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, extensionPlateThickness, extensionPlateAxialPosition, extensionGap, shoe.SlopeAngle, shoe.TopPlateOffset, shoe.HorizontalPlateLength, shoe.VerticalPlateLength);
                         break;
 
                     case 4:
                         // The typed spacing is overridden so that the legs sit flush inside the
                         // width. For example, width 200 and thickness 10 give 180.
-                        shoe.ShoeSpacing = num_1 - 2d * num_7;
-                        num_3 = GetLegWidthOnTop(shoe);
-                        num_10 = LegHeightToPipe(num_3, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
-                        DrawBeam_C(num_1, num_10, shoe.ShoeLength, num_8, num_7, shoe.ShoeSpacing, flag_1, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, num_4, num_6, num_5, shoe.SlopeAngle, shoe.TopPlateOffset, shoe.HorizontalPlateLength, shoe.VerticalPlateLength);
+                        shoe.ShoeSpacing = width - 2d * webThickness;
+                        legWidthOnTop = GetLegWidthOnTop(shoe);
+                        legHeight = LegHeightToPipe(legWidthOnTop, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
+                        DrawBeam_C(width, legHeight, shoe.ShoeLength, flangeThickness, webThickness, shoe.ShoeSpacing, drawAsPlates, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, extensionPlateThickness, extensionPlateAxialPosition, extensionGap, shoe.SlopeAngle, shoe.TopPlateOffset, shoe.HorizontalPlateLength, shoe.VerticalPlateLength);
                         break;
 
                     case 5:
-                        num_3 = GetLegWidthOnTop(shoe);
-                        num_10 = LegHeightToPipe(num_3, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
-                        DrawBeam_W(num_1, num_10, shoe.ShoeLength, num_8, num_7, flag_1, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, num_4, num_6, num_5, shoe.SlopeAngle, shoe.TopPlateOffset, shoe.HorizontalPlateLength, shoe.VerticalPlateLength, 0d);
+                        legWidthOnTop = GetLegWidthOnTop(shoe);
+                        legHeight = LegHeightToPipe(legWidthOnTop, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
+                        DrawBeam_W(width, legHeight, shoe.ShoeLength, flangeThickness, webThickness, drawAsPlates, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, extensionPlateThickness, extensionPlateAxialPosition, extensionGap, shoe.SlopeAngle, shoe.TopPlateOffset, shoe.HorizontalPlateLength, shoe.VerticalPlateLength, 0d);
                         break;
 
                     case 6:
-                        shoe.ShoeSpacing = num_1 - 2d * num_7;
-                        num_3 = GetLegWidthOnTop(shoe);
-                        num_10 = LegHeightToPipe(num_3, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
-                        DrawBeam_2L(num_1, num_10, shoe.ShoeLength, num_8, num_7, shoe.ShoeSpacing, flag_1, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, num_4, num_6, num_5, shoe.SlopeAngle, shoe.TopPlateOffset, shoe.HorizontalPlateLength, shoe.VerticalPlateLength, 0d);
+                        shoe.ShoeSpacing = width - 2d * webThickness;
+                        legWidthOnTop = GetLegWidthOnTop(shoe);
+                        legHeight = LegHeightToPipe(legWidthOnTop, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
+                        DrawBeam_2L(width, legHeight, shoe.ShoeLength, flangeThickness, webThickness, shoe.ShoeSpacing, drawAsPlates, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, extensionPlateThickness, extensionPlateAxialPosition, extensionGap, shoe.SlopeAngle, shoe.TopPlateOffset, shoe.HorizontalPlateLength, shoe.VerticalPlateLength, 0d);
                         break;
 
                     case 7:
-                        num_10 = VLegHeightToPipe(shoe, diameter, gap, ref num_9);
-                        DrawBeam_Irregular(num_1, num_10, shoe.ShoeLength, num_8, num_7, shoe.ShoeSpacing, shoe.LegLowerSpacing, flag_1, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, num_4, num_6, num_5, shoe.HorizontalPlateLength, shoe.VerticalPlateLength, num_9);
+                        legHeight = VLegHeightToPipe(shoe, diameter, gap, ref turnAngle);
+                        DrawBeam_Irregular(width, legHeight, shoe.ShoeLength, flangeThickness, webThickness, shoe.ShoeSpacing, shoe.LegLowerSpacing, drawAsPlates, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, shoe.HasExtension, shoe.ExtensionType, shoe.TopPlateLength, shoe.TopPlateHeight, extensionPlateThickness, extensionPlateAxialPosition, extensionGap, shoe.HorizontalPlateLength, shoe.VerticalPlateLength, turnAngle);
                         break;
 
                     case 8:
                         // For type 8 the spacing must equal length minus two thicknesses. Any
                         // other value is logged and replaced.
-                        if (!(shoe.ShoeSpacing == shoe.ShoeLength - 2d * num_7))
+                        if (!(shoe.ShoeSpacing == shoe.ShoeLength - 2d * webThickness))
                         {
                             MiddleServiceProvider.ErrorLogger.Log(LogLevel.Information, "", "", "USERWARNINGMESSAGE", "AddShoe(): WARNING: You have entered an invalid value for Vetical Leg SpacingvbCrLfIt will now be updated to a valid value", "", "SmartPartComponentDefinition.cs", 1);
-                            shoe.ShoeSpacing = shoe.ShoeLength - 2d * num_7;
+                            shoe.ShoeSpacing = shoe.ShoeLength - 2d * webThickness;
                         }
-                        num_3 = GetLegWidthOnTop(shoe);
-                        num_10 = LegHeightToPipe(num_3, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
+                        legWidthOnTop = GetLegWidthOnTop(shoe);
+                        legHeight = LegHeightToPipe(legWidthOnTop, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
                         // Types 8 and 9 ignore the caller's matrix and use a fresh 90 degree turn
                         // about Z. Because of that turn, length and width are swapped in the draw
                         // call.
                         matrix = new Matrix4X4();
                         matrix.Rotate(Math.PI / 2d, new Vector(0d, 0d, 1d));
-                        DrawBeam_C(shoe.ShoeLength, num_10, num_1, num_8, num_7, shoe.ShoeSpacing, flag_1, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, false, shoe.ExtensionType, 0d, 0d, num_4, 0d, 0d, 0d, 0d, num_1, num_1);
+                        DrawBeam_C(shoe.ShoeLength, legHeight, width, flangeThickness, webThickness, shoe.ShoeSpacing, drawAsPlates, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, false, shoe.ExtensionType, 0d, 0d, extensionPlateThickness, 0d, 0d, 0d, 0d, width, width);
                         break;
 
                     case 9:
-                        num_3 = GetLegWidthOnTop(shoe);
-                        num_10 = LegHeightToPipe(num_3, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
+                        legWidthOnTop = GetLegWidthOnTop(shoe);
+                        legHeight = LegHeightToPipe(legWidthOnTop, diameter, shoe.ShoeHeight, shoe.LegHeight, gap);
                         matrix = new Matrix4X4();
                         matrix.Rotate(Math.PI / 2d, new Vector(0d, 0d, 1d));
-                        DrawBeam_Cradle(shoe.ShoeLength, num_10, num_1, num_8, num_7, num_11, flag_1, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, false, shoe.ExtensionType, 0d, 0d, 0d, 0d, 0d, 0d, 0d, num_1, num_1);
+                        DrawBeam_Cradle(shoe.ShoeLength, legHeight, width, flangeThickness, webThickness, legSpacing, drawAsPlates, outputs, matrix, outputName, name, shoe.SectionStandard, shoe.SectionType, shoe.SectionName, false, shoe.ExtensionType, 0d, 0d, 0d, 0d, 0d, 0d, 0d, width, width);
                         break;
 
                     case 10:
@@ -593,7 +584,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
             catch
             {
                 // Any failure in the shoe replaces the to-do message with an error.
-                base.ToDoListMessage = new ToDoListMessage((ToDoMessageTypes)ToDoMessageTypes.Err, SmartPartLocalizer.GetString(325, "Error in Shoe"));
+                base.ToDoListMessage = new ToDoListMessage(ToDoMessageTypes.Err, SmartPartLocalizer.GetString(325, "Error in Shoe"));
             }
         }
         /// <summary>
@@ -602,21 +593,21 @@ namespace Valnovex.SP3D.Content.Support.Symbols
         /// </summary>
         public double GetDoubleorDefaultValueonPart(Part part, string interfaceName, string propertyName, int index)
         {
-            double num_1;
-            if (((BusinessObject)part).SupportsInterface(interfaceName))
+            double value;
+            if (part.SupportsInterface(interfaceName))
             {
                 try
                 {
-                    num_1 = GetDoubleorDefaultValue(index);
+                    value = GetDoubleorDefaultValue(index);
                 }
                 catch (InvalidOperationException)
                 {
-                    num_1 = 0d;
+                    value = 0d;
                 }
             }
             else
-                num_1 = 0d;
-            return num_1;
+                value = 0d;
+            return value;
         }
         /// <summary>
         /// Returns "No Value" when the interface is missing or the read fails. This is the same
@@ -624,21 +615,21 @@ namespace Valnovex.SP3D.Content.Support.Symbols
         /// </summary>
         public string GetstringorDefaultValueonPart(Part part, string interfaceName, string propertyName, int index)
         {
-            string string_1;
-            if (((BusinessObject)part).SupportsInterface(interfaceName))
+            string value;
+            if (part.SupportsInterface(interfaceName))
             {
                 try
                 {
-                    string_1 = base.GetStringInputValue(index);
+                    value = base.GetStringInputValue(index);
                 }
                 catch (InvalidOperationException)
                 {
-                    string_1 = "No Value";
+                    value = "No Value";
                 }
             }
             else
-                string_1 = "No Value";
-            return string_1;
+                value = "No Value";
+            return value;
         }
         /// <summary>
         /// Any failure reading the input gives 0, so a missing input cannot be told apart from a
@@ -646,32 +637,32 @@ namespace Valnovex.SP3D.Content.Support.Symbols
         /// </summary>
         public double GetDoubleorDefaultValue(int index)
         {
-            double num_1 = 0d;
+            double value = 0d;
             try
             {
-                num_1 = base.GetDoubleInputValue(index);
+                value = base.GetDoubleInputValue(index);
             }
             catch
             {
-                num_1 = 0d;
+                value = 0d;
             }
-            return num_1;
+            return value;
         }
         /// <summary>
         /// Returns "No Value" on failure. A successful read may still return "" or null.
         /// </summary>
         public string GetStringeorDefaultValue(int index)
         {
-            string string_1 = string.Empty;
+            string value = string.Empty;
             try
             {
-                string_1 = base.GetStringInputValue(index);
+                value = base.GetStringInputValue(index);
             }
             catch
             {
-                string_1 = "No Value";
+                value = "No Value";
             }
-            return string_1;
+            return value;
         }
         /// <summary>
         /// Omitted arguments default to 0 and take part in the comparison, so the result is never
@@ -680,24 +671,24 @@ namespace Valnovex.SP3D.Content.Support.Symbols
         /// </summary>
         public double GetGreaterValue(double Val1, double Val2, double Val3 = 0d, double Val4 = 0d, double Val5 = 0d)
         {
-            double num_1 = Val1;
-            if (Val2 > num_1)
+            double greatest = Val1;
+            if (Val2 > greatest)
             {
-                num_1 = Val2;
+                greatest = Val2;
             }
-            if (Val3 > num_1)
+            if (Val3 > greatest)
             {
-                num_1 = Val3;
+                greatest = Val3;
             }
-            if (Val4 > num_1)
+            if (Val4 > greatest)
             {
-                num_1 = Val4;
+                greatest = Val4;
             }
-            if (Val5 > num_1)
+            if (Val5 > greatest)
             {
-                num_1 = Val5;
+                greatest = Val5;
             }
-            return num_1;
+            return greatest;
         }
     }
 }
