@@ -23,7 +23,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 double steelHeight1 = 0;
                 double flangeThickness1 = 0;
                 double webThickness1 = 0;
-                double halfflangeThickness = 0;
+                double halfLength = 0;
                 double extensionPlatePosition = 0;
                 double beamLocation = 0;
                 double extensionWidth = 0;
@@ -115,24 +115,24 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 
                     // Half the length is used as the start Y, so the profile sketched at Y = -L/2
                     // and projected by L along +Y ends centred on the origin.
-                    halfflangeThickness = steelLength / 2;
+                    halfLength = steelLength / 2;
 
                     // The closed outline is built edge by edge: the outer wall, the foot, the
                     // inner wall faces below and above the horizontal member, and the top returns.
                     // These twelve segments must join end to end for ComplexString3d to form the
                     // projected profile.
-                    curCollection.Add(new Line3d(new Position(steelwidth / 2, -halfflangeThickness, steelHeight1), new Position(steelwidth / 2, -halfflangeThickness, 0)));
-                    curCollection.Add(new Line3d(new Position(steelwidth / 2, -halfflangeThickness, 0), new Position(steelwidth / 2 - webThickness1, -halfflangeThickness, 0)));
-                    curCollection.Add(new Line3d(new Position(steelwidth / 2 - webThickness1, -halfflangeThickness, 0), new Position(steelwidth / 2 - webThickness1, -halfflangeThickness, webVerticalOffset - flangeThickness1 / 2)));
-                    curCollection.Add(new Line3d(new Position(-(steelwidth / 2 - webThickness1), -halfflangeThickness, 0), new Position(-(steelwidth / 2 - webThickness1), -halfflangeThickness, webVerticalOffset - flangeThickness1 / 2)));
-                    curCollection.Add(new Line3d(new Position(steelwidth / 2 - webThickness1, -halfflangeThickness, steelHeight1), new Position(steelwidth / 2 - webThickness1, -halfflangeThickness, webVerticalOffset + flangeThickness1 / 2)));
-                    curCollection.Add(new Line3d(new Position(-(steelwidth / 2 - webThickness1), -halfflangeThickness, steelHeight1), new Position(-(steelwidth / 2 - webThickness1), -halfflangeThickness, webVerticalOffset + flangeThickness1 / 2)));
-                    curCollection.Add(new Line3d(new Position(-(steelwidth / 2 - webThickness1), -halfflangeThickness, webVerticalOffset + flangeThickness1 / 2), new Position(steelwidth / 2 - webThickness1, -halfflangeThickness, webVerticalOffset + flangeThickness1 / 2)));
-                    curCollection.Add(new Line3d(new Position(-(steelwidth / 2 - webThickness1), -halfflangeThickness, webVerticalOffset - flangeThickness1 / 2), new Position(steelwidth / 2 - webThickness1, -halfflangeThickness, webVerticalOffset - flangeThickness1 / 2)));
-                    curCollection.Add(new Line3d(new Position(-steelwidth / 2 + webThickness1, -halfflangeThickness, 0), new Position(-steelwidth / 2, -halfflangeThickness, 0)));
-                    curCollection.Add(new Line3d(new Position(-steelwidth / 2, -halfflangeThickness, 0), new Position(-steelwidth / 2, -halfflangeThickness, steelHeight1)));
-                    curCollection.Add(new Line3d(new Position(-steelwidth / 2, -halfflangeThickness, steelHeight1), new Position(-steelwidth / 2 + webThickness1, -halfflangeThickness, steelHeight1)));
-                    curCollection.Add(new Line3d(new Position(steelwidth / 2 - webThickness1, -halfflangeThickness, steelHeight1), new Position(steelwidth / 2, -halfflangeThickness, steelHeight1)));
+                    curCollection.Add(new Line3d(new Position(steelwidth / 2, -halfLength, steelHeight1), new Position(steelwidth / 2, -halfLength, 0)));
+                    curCollection.Add(new Line3d(new Position(steelwidth / 2, -halfLength, 0), new Position(steelwidth / 2 - webThickness1, -halfLength, 0)));
+                    curCollection.Add(new Line3d(new Position(steelwidth / 2 - webThickness1, -halfLength, 0), new Position(steelwidth / 2 - webThickness1, -halfLength, webVerticalOffset - flangeThickness1 / 2)));
+                    curCollection.Add(new Line3d(new Position(-(steelwidth / 2 - webThickness1), -halfLength, 0), new Position(-(steelwidth / 2 - webThickness1), -halfLength, webVerticalOffset - flangeThickness1 / 2)));
+                    curCollection.Add(new Line3d(new Position(steelwidth / 2 - webThickness1, -halfLength, steelHeight1), new Position(steelwidth / 2 - webThickness1, -halfLength, webVerticalOffset + flangeThickness1 / 2)));
+                    curCollection.Add(new Line3d(new Position(-(steelwidth / 2 - webThickness1), -halfLength, steelHeight1), new Position(-(steelwidth / 2 - webThickness1), -halfLength, webVerticalOffset + flangeThickness1 / 2)));
+                    curCollection.Add(new Line3d(new Position(-(steelwidth / 2 - webThickness1), -halfLength, webVerticalOffset + flangeThickness1 / 2), new Position(steelwidth / 2 - webThickness1, -halfLength, webVerticalOffset + flangeThickness1 / 2)));
+                    curCollection.Add(new Line3d(new Position(-(steelwidth / 2 - webThickness1), -halfLength, webVerticalOffset - flangeThickness1 / 2), new Position(steelwidth / 2 - webThickness1, -halfLength, webVerticalOffset - flangeThickness1 / 2)));
+                    curCollection.Add(new Line3d(new Position(-steelwidth / 2 + webThickness1, -halfLength, 0), new Position(-steelwidth / 2, -halfLength, 0)));
+                    curCollection.Add(new Line3d(new Position(-steelwidth / 2, -halfLength, 0), new Position(-steelwidth / 2, -halfLength, steelHeight1)));
+                    curCollection.Add(new Line3d(new Position(-steelwidth / 2, -halfLength, steelHeight1), new Position(-steelwidth / 2 + webThickness1, -halfLength, steelHeight1)));
+                    curCollection.Add(new Line3d(new Position(steelwidth / 2 - webThickness1, -halfLength, steelHeight1), new Position(steelwidth / 2, -halfLength, steelHeight1)));
 
                     var crossSection = new Projection3d(new ComplexString3d(curCollection), new Vector(0, 1, 0), beamLocation, true);
                     crossSection.Transform(matrix);
@@ -248,8 +248,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
         /// </summary>
         public double VLegHeightToPipe(SmartPartComponentDefinition.ShoeInputs shoe, double pipeDiameter, double gap)
         {
-            double stubGal = 0;
-            return VLegHeightToPipe(shoe, pipeDiameter, gap, ref stubGal);
+            double turnAngle = 0;
+            return VLegHeightToPipe(shoe, pipeDiameter, gap, ref turnAngle);
         }
 
         /// <summary>
@@ -266,7 +266,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 double steelLength1 = 0;
                 double flangeThickness1 = 0;
                 double webThickness1 = 0;
-                double halfflangeThickness = 0;
+                double profileY = 0;
 
                 double y = 0;
                 double b = 0;
@@ -327,7 +327,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 // cos(angle). For example, a thickness of 10 at 29.05 degrees gives about 11.44.
                 gamma1 = webThickness1 / Math.Cos(angleat * Math.PI / 180);
 
-                halfflangeThickness = -steelLength1 / 2;
+                profileY = -steelLength1 / 2;
 
                 // These checks only post to-do messages and do not stop drawing. Each one
                 // overwrites the previous one, so only the last failing check is shown.
@@ -386,18 +386,18 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 {
                     // The solid profile is traced at Y = -L/2 and then projected L along
                     // +Y, so like the plate mode it is centred on Y = 0.
-                    curCollection.Add(new Line3d(new Position(-steelWidth1 / 2, halfflangeThickness, 0), new Position(steelWidth1 / 2, halfflangeThickness, 0)));
-                    curCollection.Add(new Line3d(new Position(steelWidth1 / 2, halfflangeThickness, 0), new Position(steelWidth1 / 2, halfflangeThickness, flangeThickness1)));
-                    curCollection.Add(new Line3d(new Position(steelWidth1 / 2, halfflangeThickness, flangeThickness1), new Position(lowerLegSpacing / 2 + gamma1, halfflangeThickness, flangeThickness1)));
-                    curCollection.Add(new Line3d(new Position(lowerLegSpacing / 2 + gamma1, halfflangeThickness, flangeThickness1), new Position(upperLegSpacing / 2 + gamma1, halfflangeThickness, steelHeight1)));
-                    curCollection.Add(new Line3d(new Position(upperLegSpacing / 2 + gamma1, halfflangeThickness, steelHeight1), new Position(upperLegSpacing / 2, halfflangeThickness, steelHeight1)));
-                    curCollection.Add(new Line3d(new Position(upperLegSpacing / 2, halfflangeThickness, steelHeight1), new Position(lowerLegSpacing / 2, halfflangeThickness, flangeThickness1)));
-                    curCollection.Add(new Line3d(new Position(lowerLegSpacing / 2, halfflangeThickness, flangeThickness1), new Position(-lowerLegSpacing / 2, halfflangeThickness, flangeThickness1)));
-                    curCollection.Add(new Line3d(new Position(-lowerLegSpacing / 2, halfflangeThickness, flangeThickness1), new Position(-upperLegSpacing / 2, halfflangeThickness, steelHeight1)));
-                    curCollection.Add(new Line3d(new Position(-upperLegSpacing / 2, halfflangeThickness, steelHeight1), new Position(-upperLegSpacing / 2 - gamma1, halfflangeThickness, steelHeight1)));
-                    curCollection.Add(new Line3d(new Position(-upperLegSpacing / 2 - gamma1, halfflangeThickness, steelHeight1), new Position(-lowerLegSpacing / 2 - gamma1, halfflangeThickness, flangeThickness1)));
-                    curCollection.Add(new Line3d(new Position(-lowerLegSpacing / 2 - gamma1, halfflangeThickness, flangeThickness1), new Position(-steelWidth1 / 2, halfflangeThickness, flangeThickness1)));
-                    curCollection.Add(new Line3d(new Position(-steelWidth1 / 2, halfflangeThickness, flangeThickness1), new Position(-steelWidth1 / 2, halfflangeThickness, 0)));
+                    curCollection.Add(new Line3d(new Position(-steelWidth1 / 2, profileY, 0), new Position(steelWidth1 / 2, profileY, 0)));
+                    curCollection.Add(new Line3d(new Position(steelWidth1 / 2, profileY, 0), new Position(steelWidth1 / 2, profileY, flangeThickness1)));
+                    curCollection.Add(new Line3d(new Position(steelWidth1 / 2, profileY, flangeThickness1), new Position(lowerLegSpacing / 2 + gamma1, profileY, flangeThickness1)));
+                    curCollection.Add(new Line3d(new Position(lowerLegSpacing / 2 + gamma1, profileY, flangeThickness1), new Position(upperLegSpacing / 2 + gamma1, profileY, steelHeight1)));
+                    curCollection.Add(new Line3d(new Position(upperLegSpacing / 2 + gamma1, profileY, steelHeight1), new Position(upperLegSpacing / 2, profileY, steelHeight1)));
+                    curCollection.Add(new Line3d(new Position(upperLegSpacing / 2, profileY, steelHeight1), new Position(lowerLegSpacing / 2, profileY, flangeThickness1)));
+                    curCollection.Add(new Line3d(new Position(lowerLegSpacing / 2, profileY, flangeThickness1), new Position(-lowerLegSpacing / 2, profileY, flangeThickness1)));
+                    curCollection.Add(new Line3d(new Position(-lowerLegSpacing / 2, profileY, flangeThickness1), new Position(-upperLegSpacing / 2, profileY, steelHeight1)));
+                    curCollection.Add(new Line3d(new Position(-upperLegSpacing / 2, profileY, steelHeight1), new Position(-upperLegSpacing / 2 - gamma1, profileY, steelHeight1)));
+                    curCollection.Add(new Line3d(new Position(-upperLegSpacing / 2 - gamma1, profileY, steelHeight1), new Position(-lowerLegSpacing / 2 - gamma1, profileY, flangeThickness1)));
+                    curCollection.Add(new Line3d(new Position(-lowerLegSpacing / 2 - gamma1, profileY, flangeThickness1), new Position(-steelWidth1 / 2, profileY, flangeThickness1)));
+                    curCollection.Add(new Line3d(new Position(-steelWidth1 / 2, profileY, flangeThickness1), new Position(-steelWidth1 / 2, profileY, 0)));
 
                     Projection3d crossSection1 = new Projection3d(new ComplexString3d(curCollection), new Vector(0, 1, 0), steelLength1, true);
 

@@ -3,7 +3,7 @@ using System.Linq;
 using System.Text;
 using System.Collections.ObjectModel;
 
-using Interafces = Valnovex.SP3D.Common.Middle;
+using Middle = Valnovex.SP3D.Common.Middle;
 using SupportHelper = Valnovex.SP3D.Support.Middle;
 
 namespace Valnovex.SP3D.Content.Support.Symbols
@@ -16,16 +16,16 @@ namespace Valnovex.SP3D.Content.Support.Symbols
         /// replaced in place on yokeClamp and its UBolt, so the caller sees the corrected values
         /// afterwards.
         /// </summary>
-        public void AddYokeClamp(SmartPartComponentDefinition.YokeClampInputs yokeClamp, Interafces.Matrix4X4 matrix, Interafces.OutputDictionary outputs, string outputName)
+        public void AddYokeClamp(SmartPartComponentDefinition.YokeClampInputs yokeClamp, Middle.Matrix4X4 matrix, Middle.OutputDictionary outputs, string outputName)
         {
             try
             {
                 int intError = 0;
                 string[] strError = new string[intError];
                 StringBuilder strErrorBuilder = new StringBuilder();
-                Interafces.Services.SymbolGeometryHelper aGeomHelper = new Interafces.Services.SymbolGeometryHelper();
-                aGeomHelper.ActivePosition = new Interafces.Position(0.0, 0.0, 0.0);
-                aGeomHelper.SetOrientation(new Interafces.Vector(0, 0, 1), new Interafces.Vector(1, 0, 0));
+                Middle.Services.SymbolGeometryHelper aGeomHelper = new Middle.Services.SymbolGeometryHelper();
+                aGeomHelper.ActivePosition = new Middle.Position(0.0, 0.0, 0.0);
+                aGeomHelper.SetOrientation(new Middle.Vector(0, 0, 1), new Middle.Vector(1, 0, 0));
 
                 // These three checks only collect warning text; drawing still goes ahead with the
                 // values as given, and the text is posted as one warning at the end.
@@ -124,33 +124,33 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 // along +X. The first point is repeated at the end to close it.
                 if (yokeClamp.Length6 != yokeClamp.Length3 && yokeClamp.Length6 != yokeClamp.Length7)
                 {
-                    Collection<Interafces.Position> Positions = new Collection<Interafces.Position>();
-                    Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height5));
-                    Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length6 / 2, yokeClamp.Height4));
-                    Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length3 / 2, yokeClamp.Height4));
-                    Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length3 / 2, yokeClamp.Height3));
-                    Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length6 / 2, yokeClamp.Height3));
+                    Collection<Middle.Position> Positions = new Collection<Middle.Position>();
+                    Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height5));
+                    Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length6 / 2, yokeClamp.Height4));
+                    Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length3 / 2, yokeClamp.Height4));
+                    Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length3 / 2, yokeClamp.Height3));
+                    Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length6 / 2, yokeClamp.Height3));
                     if (yokeClamp.Height7 > 0)
                     {
-                        Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height7));
-                        Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, yokeClamp.Length7 / 2, yokeClamp.Height7));
+                        Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height7));
+                        Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, yokeClamp.Length7 / 2, yokeClamp.Height7));
                     }
                     else
                     {
-                        Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height5 - (yokeClamp.Height4 - yokeClamp.Height3)));
-                        Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, yokeClamp.Length7 / 2, yokeClamp.Height5 - (yokeClamp.Height4 - yokeClamp.Height3)));
+                        Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height5 - (yokeClamp.Height4 - yokeClamp.Height3)));
+                        Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, yokeClamp.Length7 / 2, yokeClamp.Height5 - (yokeClamp.Height4 - yokeClamp.Height3)));
                     }
-                    Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, yokeClamp.Length6 / 2, yokeClamp.Height3));
-                    Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, yokeClamp.Length3 / 2, yokeClamp.Height3));
-                    Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, yokeClamp.Length3 / 2, yokeClamp.Height4));
-                    Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, yokeClamp.Length6 / 2, yokeClamp.Height4));
-                    Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, yokeClamp.Length7 / 2, yokeClamp.Height5));
-                    Positions.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height5));
+                    Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, yokeClamp.Length6 / 2, yokeClamp.Height3));
+                    Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, yokeClamp.Length3 / 2, yokeClamp.Height3));
+                    Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, yokeClamp.Length3 / 2, yokeClamp.Height4));
+                    Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, yokeClamp.Length6 / 2, yokeClamp.Height4));
+                    Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, yokeClamp.Length7 / 2, yokeClamp.Height5));
+                    Positions.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height5));
 
-                    Collection<Interafces.ICurve> Curves = new Collection<Interafces.ICurve>();
-                    Curves.Add(new Interafces.LineString3d(Positions));
-                    Interafces.Vector Vector = new Interafces.Vector(yokeClamp.Width3, 0, 0);
-                    Interafces.Projection3d projectString = new Interafces.Projection3d(new Interafces.ComplexString3d(Curves), Vector, Vector.Length, true);
+                    Collection<Middle.ICurve> Curves = new Collection<Middle.ICurve>();
+                    Curves.Add(new Middle.LineString3d(Positions));
+                    Middle.Vector Vector = new Middle.Vector(yokeClamp.Width3, 0, 0);
+                    Middle.Projection3d projectString = new Middle.Projection3d(new Middle.ComplexString3d(Curves), Vector, Vector.Length, true);
                     projectString.Transform(matrix);
                     outputs.Add(outputName + "TopShp", projectString);
                 }
@@ -160,23 +160,23 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     // steps in halfway between Length7 and Length3. Example: Length7 = 40 and
                     // Length3 = 200 give intLength2 = 120, that is ±60.
                     double intLength2 = yokeClamp.Length7 + (yokeClamp.Length3 - yokeClamp.Length7) / 2;
-                    Collection<Interafces.Position> PositionsX = new Collection<Interafces.Position>();
-                    PositionsX.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height5));
-                    PositionsX.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length3 / 2, yokeClamp.Height4));
-                    PositionsX.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length3 / 2, yokeClamp.Height3));
-                    PositionsX.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -intLength2 / 2, yokeClamp.Height3));
-                    PositionsX.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height5 - (yokeClamp.Height4 - yokeClamp.Height3)));
-                    PositionsX.Add(new Interafces.Position(-yokeClamp.Width3 / 2, yokeClamp.Length7 / 2, yokeClamp.Height5 - (yokeClamp.Height4 - yokeClamp.Height3)));
-                    PositionsX.Add(new Interafces.Position(-yokeClamp.Width3 / 2, intLength2 / 2, yokeClamp.Height3));
-                    PositionsX.Add(new Interafces.Position(-yokeClamp.Width3 / 2, yokeClamp.Length3 / 2, yokeClamp.Height3));
-                    PositionsX.Add(new Interafces.Position(-yokeClamp.Width3 / 2, yokeClamp.Length3 / 2, yokeClamp.Height4));
-                    PositionsX.Add(new Interafces.Position(-yokeClamp.Width3 / 2, yokeClamp.Length7 / 2, yokeClamp.Height5));
-                    PositionsX.Add(new Interafces.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height5));
+                    Collection<Middle.Position> PositionsX = new Collection<Middle.Position>();
+                    PositionsX.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height5));
+                    PositionsX.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length3 / 2, yokeClamp.Height4));
+                    PositionsX.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length3 / 2, yokeClamp.Height3));
+                    PositionsX.Add(new Middle.Position(-yokeClamp.Width3 / 2, -intLength2 / 2, yokeClamp.Height3));
+                    PositionsX.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height5 - (yokeClamp.Height4 - yokeClamp.Height3)));
+                    PositionsX.Add(new Middle.Position(-yokeClamp.Width3 / 2, yokeClamp.Length7 / 2, yokeClamp.Height5 - (yokeClamp.Height4 - yokeClamp.Height3)));
+                    PositionsX.Add(new Middle.Position(-yokeClamp.Width3 / 2, intLength2 / 2, yokeClamp.Height3));
+                    PositionsX.Add(new Middle.Position(-yokeClamp.Width3 / 2, yokeClamp.Length3 / 2, yokeClamp.Height3));
+                    PositionsX.Add(new Middle.Position(-yokeClamp.Width3 / 2, yokeClamp.Length3 / 2, yokeClamp.Height4));
+                    PositionsX.Add(new Middle.Position(-yokeClamp.Width3 / 2, yokeClamp.Length7 / 2, yokeClamp.Height5));
+                    PositionsX.Add(new Middle.Position(-yokeClamp.Width3 / 2, -yokeClamp.Length7 / 2, yokeClamp.Height5));
 
-                    Collection<Interafces.ICurve> Curves2 = new Collection<Interafces.ICurve>();
-                    Curves2.Add(new Interafces.LineString3d(PositionsX));
-                    Interafces.Vector Vector = new Interafces.Vector(yokeClamp.Width3, 0, 0);
-                    Interafces.Projection3d projectString = new Interafces.Projection3d(new Interafces.ComplexString3d(Curves2), Vector, Vector.Length, true);
+                    Collection<Middle.ICurve> Curves2 = new Collection<Middle.ICurve>();
+                    Curves2.Add(new Middle.LineString3d(PositionsX));
+                    Middle.Vector Vector = new Middle.Vector(yokeClamp.Width3, 0, 0);
+                    Middle.Projection3d projectString = new Middle.Projection3d(new Middle.ComplexString3d(Curves2), Vector, Vector.Length, true);
                     projectString.Transform(matrix);
                     outputs.Add(outputName + "TopShp", projectString);
                 }
@@ -194,50 +194,50 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                             // span beyond the central gap. It is Width4 deep and runs from Height5
                             // up to RodTakeOut + Height6, so it reaches Height6 above the pin
                             // centre.
-                            aGeomHelper.ActivePosition = new Interafces.Position(-yokeClamp.Width4 / 2, (yokeClamp.Length4 - yokeClamp.Length5) / 4 + yokeClamp.Length5 / 2, yokeClamp.Height5 + (yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5) / 2);
-                            aGeomHelper.SetOrientation(new Interafces.Vector(1, 0, 0), new Interafces.Vector(0, 1, 0));
-                            Interafces.Projection3d dBox = aGeomHelper.CreateBox(null, yokeClamp.Width4, (yokeClamp.Length4 - yokeClamp.Length5) / 2, yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5);
+                            aGeomHelper.ActivePosition = new Middle.Position(-yokeClamp.Width4 / 2, (yokeClamp.Length4 - yokeClamp.Length5) / 4 + yokeClamp.Length5 / 2, yokeClamp.Height5 + (yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5) / 2);
+                            aGeomHelper.SetOrientation(new Middle.Vector(1, 0, 0), new Middle.Vector(0, 1, 0));
+                            Middle.Projection3d dBox = aGeomHelper.CreateBox(null, yokeClamp.Width4, (yokeClamp.Length4 - yokeClamp.Length5) / 2, yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5);
                             dBox.Transform(matrix);
                             outputs.Add(outputName + "PinBoxLeft", dBox);
 
-                            aGeomHelper.ActivePosition = new Interafces.Position(-yokeClamp.Width4 / 2, -(yokeClamp.Length4 - yokeClamp.Length5) / 4 - yokeClamp.Length5 / 2, yokeClamp.Height5 + (yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5) / 2);
-                            aGeomHelper.SetOrientation(new Interafces.Vector(1, 0, 0), new Interafces.Vector(0, 1, 0));
-                            Interafces.Projection3d dBox2 = aGeomHelper.CreateBox(null, yokeClamp.Width4, (yokeClamp.Length4 - yokeClamp.Length5) / 2, yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5);
+                            aGeomHelper.ActivePosition = new Middle.Position(-yokeClamp.Width4 / 2, -(yokeClamp.Length4 - yokeClamp.Length5) / 4 - yokeClamp.Length5 / 2, yokeClamp.Height5 + (yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5) / 2);
+                            aGeomHelper.SetOrientation(new Middle.Vector(1, 0, 0), new Middle.Vector(0, 1, 0));
+                            Middle.Projection3d dBox2 = aGeomHelper.CreateBox(null, yokeClamp.Width4, (yokeClamp.Length4 - yokeClamp.Length5) / 2, yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5);
                             dBox2.Transform(matrix);
                             outputs.Add(outputName + "PinBoxRight", dBox2);
 
                             // A fresh helper is used so the box position and orientation do not
                             // carry over into the cylinder. The cylinder starts at one pin end and
                             // runs Pin1Length along the axis.
-                            aGeomHelper = new Interafces.Services.SymbolGeometryHelper();
-                            Interafces.Vector Vector1 = new Interafces.Position(0, yokeClamp.Pin1Length / 2, yokeClamp.RodTakeOut).Subtract(new Interafces.Position(0, -yokeClamp.Pin1Length / 2, yokeClamp.RodTakeOut));
-                            Interafces.Vector Vector2 = Vector1.GetOrthogonalVector();
-                            aGeomHelper.ActivePosition = new Interafces.Position(0, -yokeClamp.Pin1Length / 2, yokeClamp.RodTakeOut);
+                            aGeomHelper = new Middle.Services.SymbolGeometryHelper();
+                            Middle.Vector Vector1 = new Middle.Position(0, yokeClamp.Pin1Length / 2, yokeClamp.RodTakeOut).Subtract(new Middle.Position(0, -yokeClamp.Pin1Length / 2, yokeClamp.RodTakeOut));
+                            Middle.Vector Vector2 = Vector1.GetOrthogonalVector();
+                            aGeomHelper.ActivePosition = new Middle.Position(0, -yokeClamp.Pin1Length / 2, yokeClamp.RodTakeOut);
                             aGeomHelper.SetOrientation(Vector1, Vector2);
-                            Interafces.Projection3d dCylinder = aGeomHelper.CreateCylinder(null, yokeClamp.Pin1Diameter / 2, Vector1.Length);
+                            Middle.Projection3d dCylinder = aGeomHelper.CreateCylinder(null, yokeClamp.Pin1Diameter / 2, Vector1.Length);
                             dCylinder.Transform(matrix);
                             outputs.Add(outputName + "PinCylinder", dCylinder);
                         }
                         else
                         {
-                            aGeomHelper.ActivePosition = new Interafces.Position(-yokeClamp.Width4 / 2, (yokeClamp.Length4 - yokeClamp.Length5) / 4 + yokeClamp.Length5 / 2, yokeClamp.Height5 + (yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5) / 2);
-                            aGeomHelper.SetOrientation(new Interafces.Vector(1, 0, 0), new Interafces.Vector(0, 1, 0));
-                            Interafces.Projection3d dBox = aGeomHelper.CreateBox(null, yokeClamp.Width4, (yokeClamp.Length4 - yokeClamp.Length5) / 2, yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5);
+                            aGeomHelper.ActivePosition = new Middle.Position(-yokeClamp.Width4 / 2, (yokeClamp.Length4 - yokeClamp.Length5) / 4 + yokeClamp.Length5 / 2, yokeClamp.Height5 + (yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5) / 2);
+                            aGeomHelper.SetOrientation(new Middle.Vector(1, 0, 0), new Middle.Vector(0, 1, 0));
+                            Middle.Projection3d dBox = aGeomHelper.CreateBox(null, yokeClamp.Width4, (yokeClamp.Length4 - yokeClamp.Length5) / 2, yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5);
                             dBox.Transform(matrix);
                             outputs.Add(outputName + "PinBoxLeft", dBox);
 
-                            aGeomHelper.ActivePosition = new Interafces.Position(-yokeClamp.Width4 / 2, -(yokeClamp.Length4 - yokeClamp.Length5) / 4 - yokeClamp.Length5 / 2, yokeClamp.Height5 + (yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5) / 2);
-                            aGeomHelper.SetOrientation(new Interafces.Vector(1, 0, 0), new Interafces.Vector(0, 1, 0));
-                            Interafces.Projection3d dBox2 = aGeomHelper.CreateBox(null, yokeClamp.Width4, (yokeClamp.Length4 - yokeClamp.Length5) / 2, yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5);
+                            aGeomHelper.ActivePosition = new Middle.Position(-yokeClamp.Width4 / 2, -(yokeClamp.Length4 - yokeClamp.Length5) / 4 - yokeClamp.Length5 / 2, yokeClamp.Height5 + (yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5) / 2);
+                            aGeomHelper.SetOrientation(new Middle.Vector(1, 0, 0), new Middle.Vector(0, 1, 0));
+                            Middle.Projection3d dBox2 = aGeomHelper.CreateBox(null, yokeClamp.Width4, (yokeClamp.Length4 - yokeClamp.Length5) / 2, yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5);
                             dBox2.Transform(matrix);
                             outputs.Add(outputName + "PinBoxRight", dBox2);
 
-                            aGeomHelper = new Interafces.Services.SymbolGeometryHelper();
-                            Interafces.Vector Vector1 = new Interafces.Position(yokeClamp.Pin1Length / 2, 0, yokeClamp.RodTakeOut).Subtract(new Interafces.Position(-yokeClamp.Pin1Length / 2, 0, yokeClamp.RodTakeOut));
-                            Interafces.Vector Vector2 = Vector1.GetOrthogonalVector();
-                            aGeomHelper.ActivePosition = new Interafces.Position(-yokeClamp.Pin1Length / 2, 0, yokeClamp.RodTakeOut);
+                            aGeomHelper = new Middle.Services.SymbolGeometryHelper();
+                            Middle.Vector Vector1 = new Middle.Position(yokeClamp.Pin1Length / 2, 0, yokeClamp.RodTakeOut).Subtract(new Middle.Position(-yokeClamp.Pin1Length / 2, 0, yokeClamp.RodTakeOut));
+                            Middle.Vector Vector2 = Vector1.GetOrthogonalVector();
+                            aGeomHelper.ActivePosition = new Middle.Position(-yokeClamp.Pin1Length / 2, 0, yokeClamp.RodTakeOut);
                             aGeomHelper.SetOrientation(Vector1, Vector2);
-                            Interafces.Projection3d dCylinder = aGeomHelper.CreateCylinder(null, yokeClamp.Pin1Diameter / 2, Vector1.Length);
+                            Middle.Projection3d dCylinder = aGeomHelper.CreateCylinder(null, yokeClamp.Pin1Diameter / 2, Vector1.Length);
                             dCylinder.Transform(matrix);
                             outputs.Add(outputName + "PinCylinder", dCylinder);
                         }
@@ -246,18 +246,18 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     {
                         // A lug uses only one box, on the negative-Y side, still named PinBoxLeft,
                         // and a cylinder of length Length4.
-                        aGeomHelper.ActivePosition = new Interafces.Position(-yokeClamp.Width4 / 2, -(yokeClamp.Length4 - yokeClamp.Length5) / 4 - yokeClamp.Length5 / 2, yokeClamp.Height5 + (yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5) / 2);
-                        aGeomHelper.SetOrientation(new Interafces.Vector(1, 0, 0), new Interafces.Vector(0, 1, 0));
-                        Interafces.Projection3d dBox2 = aGeomHelper.CreateBox(null, yokeClamp.Width4, (yokeClamp.Length4 - yokeClamp.Length5) / 2, yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5);
+                        aGeomHelper.ActivePosition = new Middle.Position(-yokeClamp.Width4 / 2, -(yokeClamp.Length4 - yokeClamp.Length5) / 4 - yokeClamp.Length5 / 2, yokeClamp.Height5 + (yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5) / 2);
+                        aGeomHelper.SetOrientation(new Middle.Vector(1, 0, 0), new Middle.Vector(0, 1, 0));
+                        Middle.Projection3d dBox2 = aGeomHelper.CreateBox(null, yokeClamp.Width4, (yokeClamp.Length4 - yokeClamp.Length5) / 2, yokeClamp.RodTakeOut + yokeClamp.Height6 - yokeClamp.Height5);
                         dBox2.Transform(matrix);
                         outputs.Add(outputName + "PinBoxLeft", dBox2);
 
-                        aGeomHelper = new Interafces.Services.SymbolGeometryHelper();
-                        Interafces.Vector Vector1 = new Interafces.Position(0, yokeClamp.Length4 / 2, yokeClamp.RodTakeOut).Subtract(new Interafces.Position(0, -yokeClamp.Length4 / 2, yokeClamp.RodTakeOut));
-                        Interafces.Vector Vector2 = Vector1.GetOrthogonalVector();
-                        aGeomHelper.ActivePosition = new Interafces.Position(0, -yokeClamp.Length4 / 2, yokeClamp.RodTakeOut);
+                        aGeomHelper = new Middle.Services.SymbolGeometryHelper();
+                        Middle.Vector Vector1 = new Middle.Position(0, yokeClamp.Length4 / 2, yokeClamp.RodTakeOut).Subtract(new Middle.Position(0, -yokeClamp.Length4 / 2, yokeClamp.RodTakeOut));
+                        Middle.Vector Vector2 = Vector1.GetOrthogonalVector();
+                        aGeomHelper.ActivePosition = new Middle.Position(0, -yokeClamp.Length4 / 2, yokeClamp.RodTakeOut);
                         aGeomHelper.SetOrientation(Vector1, Vector2);
-                        Interafces.Projection3d dCylinder = aGeomHelper.CreateCylinder(null, yokeClamp.Pin1Diameter / 2, Vector1.Length);
+                        Middle.Projection3d dCylinder = aGeomHelper.CreateCylinder(null, yokeClamp.Pin1Diameter / 2, Vector1.Length);
                         dCylinder.Transform(matrix);
                         outputs.Add(outputName + "PinCylinder", dCylinder);
                     }
@@ -266,9 +266,9 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 {
                     // With no pin diameter, a solid block of width TopBlockWidth fills from
                     // Height5 up to RodTakeOut.
-                    aGeomHelper.ActivePosition = new Interafces.Position(-yokeClamp.Width4 / 2, 0, yokeClamp.Height5 + (yokeClamp.RodTakeOut - yokeClamp.Height5) / 2);
-                    aGeomHelper.SetOrientation(new Interafces.Vector(1, 0, 0), new Interafces.Vector(0, 1, 0));
-                    Interafces.Projection3d dBox2 = aGeomHelper.CreateBox(null, yokeClamp.Width4, yokeClamp.TopBlockWidth, yokeClamp.RodTakeOut - yokeClamp.Height5);
+                    aGeomHelper.ActivePosition = new Middle.Position(-yokeClamp.Width4 / 2, 0, yokeClamp.Height5 + (yokeClamp.RodTakeOut - yokeClamp.Height5) / 2);
+                    aGeomHelper.SetOrientation(new Middle.Vector(1, 0, 0), new Middle.Vector(0, 1, 0));
+                    Middle.Projection3d dBox2 = aGeomHelper.CreateBox(null, yokeClamp.Width4, yokeClamp.TopBlockWidth, yokeClamp.RodTakeOut - yokeClamp.Height5);
                     dBox2.Transform(matrix);
                     outputs.Add(outputName + "PinBoxLeft", dBox2);
                 }
@@ -284,26 +284,26 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 
                 for (int i = 0; i <= yokeClamp.Multi1Qty - 1; i++)
                 {
-                    Interafces.Matrix4X4 UBoltMatrix = new Interafces.Matrix4X4();
+                    Middle.Matrix4X4 UBoltMatrix = new Middle.Matrix4X4();
                     UBoltMatrix.SetIdentity();
-                    UBoltMatrix.Translate(new Interafces.Vector(dc[i] - yokeClamp.Width3 / 2, 0, 0));
+                    UBoltMatrix.Translate(new Middle.Vector(dc[i] - yokeClamp.Width3 / 2, 0, 0));
                     // The U-bolt is turned half a turn about X so that it hangs down around the
                     // pipe below the plate.
-                    UBoltMatrix.Rotate(Math.PI, new Interafces.Vector(1, 0, 0));
+                    UBoltMatrix.Rotate(Math.PI, new Middle.Vector(1, 0, 0));
                     this.AddUBolt(yokeClamp.UBolt, yokeClamp.Diameter1, UBoltMatrix, outputs, outputName + "UBolt" + (i + 1));
                 }
                 for (int i = 0; i <= yokeClamp.Multi1Qty - 1; i++)
                 {
-                    Interafces.Matrix4X4 NutMatrix = new Interafces.Matrix4X4();
+                    Middle.Matrix4X4 NutMatrix = new Middle.Matrix4X4();
                     // Each U-bolt gets two stacked nuts on each leg, sitting on the plate top at
                     // Height4. The upper nut starts one nut length (ShapeLength) higher.
-                    NutMatrix.Origin = new Interafces.Position(dc[i] - yokeClamp.Width3 / 2, yokeClamp.UBolt.UBoltWidth / 2, yokeClamp.Height4);
+                    NutMatrix.Origin = new Middle.Position(dc[i] - yokeClamp.Width3 / 2, yokeClamp.UBolt.UBoltWidth / 2, yokeClamp.Height4);
                     this.AddNut(yokeClamp.Nut1, NutMatrix, outputs, outputName + "Nut1_" + i);
-                    NutMatrix.Origin = new Interafces.Position(dc[i] - yokeClamp.Width3 / 2, yokeClamp.UBolt.UBoltWidth / 2, yokeClamp.Height4 + yokeClamp.Nut1.ShapeLength);
+                    NutMatrix.Origin = new Middle.Position(dc[i] - yokeClamp.Width3 / 2, yokeClamp.UBolt.UBoltWidth / 2, yokeClamp.Height4 + yokeClamp.Nut1.ShapeLength);
                     this.AddNut(yokeClamp.Nut2, NutMatrix, outputs, outputName + "Nut2_" + i);
-                    NutMatrix.Origin = new Interafces.Position(dc[i] - yokeClamp.Width3 / 2, -yokeClamp.UBolt.UBoltWidth / 2, yokeClamp.Height4);
+                    NutMatrix.Origin = new Middle.Position(dc[i] - yokeClamp.Width3 / 2, -yokeClamp.UBolt.UBoltWidth / 2, yokeClamp.Height4);
                     this.AddNut(yokeClamp.Nut3, NutMatrix, outputs, outputName + "Nut3_" + i);
-                    NutMatrix.Origin = new Interafces.Position(dc[i] - yokeClamp.Width3 / 2, -yokeClamp.UBolt.UBoltWidth / 2, yokeClamp.Height4 + yokeClamp.Nut3.ShapeLength);
+                    NutMatrix.Origin = new Middle.Position(dc[i] - yokeClamp.Width3 / 2, -yokeClamp.UBolt.UBoltWidth / 2, yokeClamp.Height4 + yokeClamp.Nut3.ShapeLength);
                     this.AddNut(yokeClamp.Nut4, NutMatrix, outputs, outputName + "Nut4_" + i);
                 }
                 for (int i = 0; i <= yokeClamp.Multi1Qty - 1; i++)
@@ -313,20 +313,20 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     // Like the U-bolts, these use dc[i] with the -Width3 / 2 shift.
                     if (yokeClamp.Height1 > 0 && yokeClamp.Width1 > 0 && yokeClamp.Length1 > 0)
                     {
-                        aGeomHelper = new Interafces.Services.SymbolGeometryHelper();
-                        aGeomHelper.ActivePosition = new Interafces.Position(dc[i] - yokeClamp.Width3 / 2, 0, yokeClamp.Diameter1 / 2 + yokeClamp.Gap1);
-                        aGeomHelper.SetOrientation(new Interafces.Vector(1, 0, 0), new Interafces.Vector(0, 1, 0));
-                        Interafces.Projection3d dBox = aGeomHelper.CreateBox(null, yokeClamp.Length1, yokeClamp.Width1, yokeClamp.Height1);
+                        aGeomHelper = new Middle.Services.SymbolGeometryHelper();
+                        aGeomHelper.ActivePosition = new Middle.Position(dc[i] - yokeClamp.Width3 / 2, 0, yokeClamp.Diameter1 / 2 + yokeClamp.Gap1);
+                        aGeomHelper.SetOrientation(new Middle.Vector(1, 0, 0), new Middle.Vector(0, 1, 0));
+                        Middle.Projection3d dBox = aGeomHelper.CreateBox(null, yokeClamp.Length1, yokeClamp.Width1, yokeClamp.Height1);
                         dBox.Transform(matrix);
                         outputs.Add(outputName + "Block1_" + i, dBox);
                     }
 
                     if (yokeClamp.Height2 > 0 && yokeClamp.Width2 > 0 && yokeClamp.Length2 > 0)
                     {
-                        aGeomHelper = new Interafces.Services.SymbolGeometryHelper();
-                        aGeomHelper.ActivePosition = new Interafces.Position(dc[i] - yokeClamp.Width3 / 2, 0, yokeClamp.Diameter1 / 2 + yokeClamp.Gap1 - yokeClamp.Height2);
-                        aGeomHelper.SetOrientation(new Interafces.Vector(1, 0, 0), new Interafces.Vector(0, 1, 0));
-                        Interafces.Projection3d dBox = aGeomHelper.CreateBox(null, yokeClamp.Length2, yokeClamp.Width2, yokeClamp.Height2);
+                        aGeomHelper = new Middle.Services.SymbolGeometryHelper();
+                        aGeomHelper.ActivePosition = new Middle.Position(dc[i] - yokeClamp.Width3 / 2, 0, yokeClamp.Diameter1 / 2 + yokeClamp.Gap1 - yokeClamp.Height2);
+                        aGeomHelper.SetOrientation(new Middle.Vector(1, 0, 0), new Middle.Vector(0, 1, 0));
+                        Middle.Projection3d dBox = aGeomHelper.CreateBox(null, yokeClamp.Length2, yokeClamp.Width2, yokeClamp.Height2);
                         dBox.Transform(matrix);
                         outputs.Add(outputName + "Block2_" + i, dBox);
                     }
@@ -334,10 +334,10 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 
                 // Strap positions are spaced the same way as the U-bolts, but with the strap stock
                 // width as the item size.
-                double[] strapPoistion = new double[(int)yokeClamp.Multi2Qty];
+                double[] strapPosition = new double[(int)yokeClamp.Multi2Qty];
                 for (int i = 0; i <= yokeClamp.Multi2Qty - 1; i++)
                 {
-                    strapPoistion[i] = MultiPosition(yokeClamp.Width3, yokeClamp.Multi2Qty, yokeClamp.Multi2LocateBy, yokeClamp.Multi2Location, yokeClamp.Strap.StrapStockWidth)[i];
+                    strapPosition[i] = MultiPosition(yokeClamp.Width3, yokeClamp.Multi2Qty, yokeClamp.Multi2LocateBy, yokeClamp.Multi2Location, yokeClamp.Strap.StrapStockWidth)[i];
                 }
                 for (int i = 0; i <= yokeClamp.Multi2Qty - 1; i++)
                 {
@@ -345,18 +345,18 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     // result.
                     if (yokeClamp.Strap.StrapWidthWings != 0 || yokeClamp.Strap.StrapWidthWings > yokeClamp.Strap.StrapWidthInside + 2 * yokeClamp.Strap.StrapThickness)
                     {
-                        Interafces.Matrix4X4 StrapMatrix = new Interafces.Matrix4X4();
+                        Middle.Matrix4X4 StrapMatrix = new Middle.Matrix4X4();
                         StrapMatrix.SetIdentity();
-                        StrapMatrix.Translate(new Interafces.Vector(strapPoistion[i] - yokeClamp.Width3 / 2, 0, 0));
-                        StrapMatrix.Rotate(Math.PI, new Interafces.Vector(1, 0, 0));
+                        StrapMatrix.Translate(new Middle.Vector(strapPosition[i] - yokeClamp.Width3 / 2, 0, 0));
+                        StrapMatrix.Rotate(Math.PI, new Middle.Vector(1, 0, 0));
                         this.AddStrap(yokeClamp.Strap, yokeClamp.Diameter1, StrapMatrix, outputs, outputName + "Strap" + (i + 1));
                     }
                     else
                     {
-                        Interafces.Matrix4X4 StrapMatrix = new Interafces.Matrix4X4();
+                        Middle.Matrix4X4 StrapMatrix = new Middle.Matrix4X4();
                         StrapMatrix.SetIdentity();
-                        StrapMatrix.Translate(new Interafces.Vector(strapPoistion[i] - yokeClamp.Width3 / 2, 0, 0));
-                        StrapMatrix.Rotate(Math.PI, new Interafces.Vector(1, 0, 0));
+                        StrapMatrix.Translate(new Middle.Vector(strapPosition[i] - yokeClamp.Width3 / 2, 0, 0));
+                        StrapMatrix.Rotate(Math.PI, new Middle.Vector(1, 0, 0));
                         this.AddStrap(yokeClamp.Strap, yokeClamp.Diameter1, StrapMatrix, outputs, outputName + "Strap" + (i + 1));
                     }
                 }
@@ -365,7 +365,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 // to the error message below.
                 if (strErrorBuilder.Length > 0)
                 {
-                    this.ToDoListMessage = new Interafces.Services.ToDoListMessage(Interafces.Services.ToDoMessageTypes.ToDoMessageWarning, strErrorBuilder.ToString());
+                    this.ToDoListMessage = new Middle.Services.ToDoListMessage(Middle.Services.ToDoMessageTypes.ToDoMessageWarning, strErrorBuilder.ToString());
                 }
             }
             catch
@@ -373,7 +373,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 // Does not overwrite a message that is already set, so an earlier warning survives
                 // a later failure.
                 if(this.ToDoListMessage== null)
-                this.ToDoListMessage = new Interafces.Services.ToDoListMessage(Interafces.Services.ToDoMessageTypes.ToDoMessageError, SmartPartLocalizer.GetString(248, "Error in AddYokeClamp"));
+                this.ToDoListMessage = new Middle.Services.ToDoListMessage(Middle.Services.ToDoMessageTypes.ToDoMessageError, SmartPartLocalizer.GetString(248, "Error in AddYokeClamp"));
             }
         }
     }
