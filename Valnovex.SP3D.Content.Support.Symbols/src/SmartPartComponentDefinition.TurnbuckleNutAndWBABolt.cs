@@ -114,7 +114,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                 {
                     switch (nut.ShapeType)
                     {
-                        case 1:// Round
+                        case NutTypes.Round:
                             // When Width2 is given and differs from Width1, the nut gets an
                             // elliptical section with Width2 along x and Width1 along y. Otherwise
                             // it is a plain cylinder.
@@ -139,7 +139,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                                 outputs.Add(outputName, centerBody1);
                             }
                             break;
-                        case 2://Square
+                        case NutTypes.Square:
                             // A missing Width2 makes the square nut take Width1 in both
                             // directions. Note that this writes back into the nut inputs.
                             if (nut.ShapeWidth2 <= 0.0)
@@ -151,7 +151,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                             centerBody2.Transform(matrix);
                             outputs.Add(outputName, centerBody2);
                             break;
-                        case 3://Hexagon
+                        case NutTypes.Hex:
                             // The six vertices lie on a circle of radius ShapeWidth1/2, so
                             // ShapeWidth1 is the across-corners size. For example, a width of 20
                             // gives apothem hexApo1 = 8.66 and hexApo2 = 5.
