@@ -295,7 +295,7 @@ Public Class FrmLog
                         'log to File
                         mLogWhere = mLogWhere Or Media.File
                         'Copy the Logfile
-                        CopyFirstLines()
+                        CopyFirstLines(Media.File)
 
                         mbLogSaved = True
                     Catch iex As System.Exception
@@ -328,8 +328,8 @@ Public Class FrmLog
             Return mXmlLogPath
         End Get
         Set(value As String)
-            ' Only assigning the same path again (case-insensitive) switches Media.XMLFile on. A
-            ' changed path writes the prolog but leaves the flag as it was.
+            ' Assigning the same path again (case-insensitive) only toggles Media.XMLFile. A
+            ' changed path writes the prolog and switches the flag on.
             If mXmlLogPath IsNot Nothing AndAlso value.ToLower() = mXmlLogPath.ToLower() Then
                 If 0 = value.Length Then
                     'Reset to log to file
@@ -372,12 +372,13 @@ Public Class FrmLog
                         oFirstLines.AppendLine(sHeader)
                     Else
                         Dim os = Environment.OSVersion
-                        oFirstLines.AppendLine("<HEADER date=""" & FrmLog.DateAsString(Now, True) & """ path=""" & FrmLog.formatXMLText(value) & """ OS=""" & os.ToString & """ app=""" & FrmLog.formatXMLText(My.Application.Info.DirectoryPath + "\" + My.Application.Info.AssemblyName) & """ ver=""" & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision & "." & My.Application.Info.Version.Build & """>")
+                        oFirstLines.AppendLine("<HEADER date=""" & FrmLog.DateAsString(Now, True) & """ path=""" & FrmLog.formatXMLText(value) & """ OS=""" & os.ToString & """ app=""" & FrmLog.formatXMLText(My.Application.Info.DirectoryPath + "\" + My.Application.Info.AssemblyName) & """ ver=""" & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build & "." & My.Application.Info.Version.Revision & """>")
                         oFirstLines.AppendLine("</HEADER>")
                     End If
                     oFirstLines.AppendLine("")
                     oFirstLines.AppendLine("<ENTRIES>")
                     My.Computer.FileSystem.WriteAllText(mXmlLogPath, oFirstLines.ToString, True)
+                    mLogWhere = mLogWhere Or Media.XMLFile
 
                 End If
             End If
@@ -413,7 +414,7 @@ Public Class FrmLog
                 ClearSheet(mExcelSheet, mlStartRow)
             End If
             'Append the existing Data
-            If AddFirstLines Then CopyFirstLines()
+            If AddFirstLines Then CopyFirstLines(Media.Sheet)
         End If
     End Sub
 
@@ -958,6 +959,7 @@ Public Class FrmLog
         End If
         If regKey IsNot Nothing Then
             FindSP3dVersion = CStr(regKey.GetValue(""))
+            regKey.Close()
         End If
     End Function
     ''' <summary>
@@ -1059,7 +1061,7 @@ Public Class FrmLog
         Dim lpos As Integer = InStr(sOut, "-")
         While lpos > 0
             'Find start char
-            Dim scha As String = Mid(sOut, lpos - 1, 1)
+            Dim scha As String = If(lpos > 1, Mid(sOut, lpos - 1, 1), "")
             Dim sita As String = Mid(sOut, lpos + 1, 1)
             Dim sres As String
             If (Not (scha = "")) And (Not (sita = "")) And scha < sita Then
@@ -1117,9 +1119,9 @@ Public Class FrmLog
             Exit Sub
         End Try
 
-        ' Rows are cleared only when the used area reaches past lStartRow, so if the last used row
-        ' equals lStartRow nothing is touched. Deleting shifts the rows below upwards.
-        If lLastRow > (lStartRow) Then
+        ' Rows are cleared only when the used area reaches lStartRow. Deleting shifts the rows
+        ' below upwards.
+        If lLastRow >= (lStartRow) Then
             'Delete values
             oSheet.Rows(lStartRow & ":" & lLastRow).Clear()
             If blnDelete Then
@@ -1167,13 +1169,12 @@ Public Class FrmLog
     ''' Copy the First lines to the log
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub CopyFirstLines()
+    Private Sub CopyFirstLines(eMedium As Media)
         Dim oCurrent As Entry
-        ' Replays every listed entry to all enabled media except the form. Attaching a file
-        ' therefore also re-sends the entries to an attached sheet or XML file, and the other way
-        ' round. Rows without a Tag are continuation lines and are skipped.
+        ' Replays every listed entry to eMedium alone, the medium just attached, so no other
+        ' medium gets them twice. Rows without a Tag are continuation lines and are skipped.
         Dim oSave As Media = mLogWhere
-        mLogWhere = mLogWhere And Not Media.Form 'Not double on Logform
+        mLogWhere = eMedium 'Not double on Logform
         For i As Integer = 0 To lstLog.Items.Count - 1
             oCurrent = CType(lstLog.Items(i).Tag, Entry)
             If oCurrent IsNot Nothing Then
@@ -1322,8 +1323,8 @@ Public Class FrmLog
                 If (oEntry.eState <= ErrorStates.ES_Error) And (oEntry.eState >= ErrorStates.ES_Tracking) Then
                     mExcelSheet.cells(mlCurRow, mExcelColSeverity).interior.color = RGB(255, 160, 160)
                 End If
-                'in All Cases -> Covert in String
-                mExcelSheet.cells(mlCurRow, mExcelColSeverity) = oEntry.sSeverity
+                'Single column -> Covert in String
+                If Not bMultiColumns Then mExcelSheet.cells(mlCurRow, mExcelColSeverity) = oEntry.sSeverity
             End If
 
             If (mExcelColDebug > 0) And (mLogFields And Fields.Debug) <> 0 Then
@@ -1459,8 +1460,9 @@ Public Class FrmLog
             .Title = "Select Path for Error Messages"
             .FileName = "Errors.log"
             .DefaultExt = "log"
-            .ShowDialog()
-            selectFileForWrite = .FileName
+            If .ShowDialog() = DialogResult.OK Then
+                selectFileForWrite = .FileName
+            End If
         End With
     End Function
 
@@ -1494,10 +1496,11 @@ Public Class FrmLog
             If lstLog.SelectedItems.Count > 0 Then
                 Dim oSubitem = lstLog.SelectedItems(0)
                 Dim sText As New StringBuilder(oSubitem.Text())
-                For Each oS1 In oSubitem.SubItems
-                    If CType(oS1, ListViewItem.ListViewSubItem).Text.Trim.Length > 0 Then
+                For iSub As Integer = 1 To oSubitem.SubItems.Count - 1
+                    Dim oS1 As ListViewItem.ListViewSubItem = oSubitem.SubItems(iSub)
+                    If oS1.Text.Trim.Length > 0 Then
                         sText.Append(vbTab)
-                        sText.Append(CType(oS1, ListViewItem.ListViewSubItem).Text)
+                        sText.Append(oS1.Text)
                     End If
                 Next
                 txtActualLine.Text = sText.ToString()
@@ -1560,10 +1563,8 @@ Public Class FrmLog
             If col = -1 AndAlso CType(x, ListViewItem).Tag IsNot Nothing AndAlso CType(y, ListViewItem).Tag IsNot Nothing Then
                 Dim oa As Entry = CType(CType(x, ListViewItem).Tag, Entry)
                 Dim ob As Entry = CType(CType(y, ListViewItem).Tag, Entry)
-                ' CInt(True) is -1. An earlier x gives -1 and anything else gives 0, which becomes
-                ' 1 below, so equal times compare as 1.
-                iret = CInt(DateTime.Compare(oa.oTime, ob.oTime) < 0)
-                If iret = 0 Then iret = 1
+                ' Equal times compare as 0.
+                iret = DateTime.Compare(oa.oTime, ob.oTime)
             Else
                 iret = String.Compare(CType(x, ListViewItem).SubItems(Math.Max(col, 0)).Text,
                                    CType(y, ListViewItem).SubItems(Math.Max(col, 0)).Text)
