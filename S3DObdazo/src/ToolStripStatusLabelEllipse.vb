@@ -38,7 +38,11 @@ Public Class ToolStripStatusLabelEllipse
             mText = value
             ' A layout width of 1000000 keeps MeasureString from wrapping. 20 pixels are left as
             ' margin.
-            If mFrm.CreateGraphics.MeasureString(value, mStrp.Font, 1000000).Width <= mStrp.Width - 20 Then
+            Dim sngWidth As Single
+            Using g As System.Drawing.Graphics = mFrm.CreateGraphics()
+                sngWidth = g.MeasureString(value, mStrp.Font, 1000000).Width
+            End Using
+            If sngWidth <= mStrp.Width - 20 Then
                 MyBase.Text = value
             Else
                 sNewLabel = ComputeTextSize(value, 0, value.Length - 2)
@@ -58,8 +62,12 @@ Public Class ToolStripStatusLabelEllipse
         End If
         ' CInt rounds halves to even, so 4.5 gives 4.
         lCenter = CInt((lower + upper) * 0.5)
-        If mFrm.CreateGraphics.MeasureString(sText.Substring(0, lCenter) + "...",
-             mStrp.Font, 1000000).Width <= mStrp.Width - 20 Then
+        Dim sngCenterWidth As Single
+        Using g As System.Drawing.Graphics = mFrm.CreateGraphics()
+            sngCenterWidth = g.MeasureString(sText.Substring(0, lCenter) + "...",
+                 mStrp.Font, 1000000).Width
+        End Using
+        If sngCenterWidth <= mStrp.Width - 20 Then
             Return ComputeTextSize(sText, lCenter, upper)
         Else
             Return ComputeTextSize(sText, lower, lCenter)
