@@ -201,7 +201,7 @@ the support automatically for testing purposes.  </p>
             ' A path starting with "\\" (UNC) or with ":" as its second character (drive letter,
             ' e.g. "C:\Docs\Help.pdf") is used as is. Anything else, e.g. "Docs\Help.pdf", is
             ' passed to ModWitz.FullPath first.
-            If Not HelpFile.StartsWith("\\") And (Not HelpFile.Substring(1, 1) = ":") Then
+            If Not HelpFile.StartsWith("\\") And Not (HelpFile.Length > 1 AndAlso HelpFile.Substring(1, 1) = ":") Then
                 HelpFile = ModWitz.FullPath(HelpFile)
             End If
 
