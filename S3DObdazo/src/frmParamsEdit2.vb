@@ -44,8 +44,13 @@ Public Class frmParamsEdit2
             ' These fields must be reset here because the previous call's editor choice would
             ' otherwise carry over.
             bUnitModified = False
+            If oRichText IsNot Nothing Then
+                Me.Controls.Remove(oRichText)
+                oRichText.Dispose()
+            End If
             oRichText = Nothing
             EnumAsCheckBox = False
+            CheckedListBox1.Visible = False
             Me.txtBox1.Visible = False
             Me.cmbBox1.Visible = False
             btnSelectFile.Visible = False
@@ -319,6 +324,11 @@ Public Class frmParamsEdit2
 
         ModifiedValue = txtBox1.Text
         If mySp3dUnit IsNot Nothing Then
+            If Not IsNumeric(txtDecimalPlaces.Text) Then
+                ModifiedValue = OriginalValue
+                MessageBox.Show("Invalid number of decimal places: " & txtDecimalPlaces.Text, myOp.Name, MessageBoxButtons.OK)
+                Return
+            End If
             Dim iNewDigits As Int16 = CType(txtDecimalPlaces.Text, Int16)
             If iNewDigits <> mySp3dUnit.dDecimalPlaces Then
                 bUnitModified = True
@@ -456,6 +466,9 @@ Public Class frmParamsEdit2
         grpSp3dUnit.Top = txtBox1.Top + txtBox1.Height + 5
         Me.Height = 250
 
+        cmbPrimary.Items.Clear()
+        cmbSecondary.Items.Clear()
+        cmbTertiary.Items.Clear()
         For Each s As String In mySp3dUnit.getValidUnits()
             cmbPrimary.Items.Add(s)
             cmbSecondary.Items.Add(s)
