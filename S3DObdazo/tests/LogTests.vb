@@ -7,10 +7,17 @@ Public Class LogTests
         gFrmLog.Output("b second", FrmLog.ErrorStates.ES_Error)
         gFrmLog.Output("a first", FrmLog.ErrorStates.ES_Warning)
         Dim texts As New List(Of String)
+        Dim sLine As String = Nothing, sDate As String = Nothing
+        File.Delete("Errors.log")
         WhenShown("FrmLog", Sub(f)
                                 Dim lst As ListView = CType(f, FrmLog).lstLog
                                 Run(f, "ColumnClick", lst, New ColumnClickEventArgs(5))
                                 texts.AddRange(lst.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text))
+                                lst.Items(0).Selected = True
+                                sDate = lst.Items(0).Text
+                                sLine = CType(f, FrmLog).txtActualLine.Text
+                                WhenShown("DialogForm", Sub(d) d.DialogResult = DialogResult.Cancel)
+                                CType(f, FrmLog).btnSave.PerformClick()
                                 CType(f, FrmLog).btnCancel.PerformClick()
                             End Sub)
         Run(oForm, "StatusStrip1_MouseDoubleClick", oForm.StatusStrip1, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
@@ -19,6 +26,10 @@ Public Class LogTests
         Assert.Equal("a first", texts(0))
         Assert.Equal("b second", texts(1))
         Assert.StartsWith("Start Logging", texts(2))
+        ' The detail line shows the date once, and Cancel in the save dialog writes no file.
+        Assert.StartsWith(sDate & vbTab, sLine)
+        Assert.DoesNotContain(sDate, sLine.Substring(1))
+        Assert.False(File.Exists("Errors.log"))
         Dim sFile As String = Path.GetTempFileName
         Assert.True(gFrmLog.SaveToFile(sFile))
         Assert.Contains(File.ReadAllLines(sFile), Function(l) l.Contains("Error: ") AndAlso l.EndsWith("b second"))
@@ -69,6 +80,7 @@ Public Class LogTests
     <InlineData("A-CX", "ABCX")>
     <InlineData("d-a", "da")>
     <InlineData("x-", "x")>
+    <InlineData("-ab", "ab")>
     Public Sub ExpandDebugMode_ExpandsRanges(ByVal sIn As String, ByVal expected As String)
         Assert.Equal(expected, FrmLog.expandDebugMode(sIn))
     End Sub
