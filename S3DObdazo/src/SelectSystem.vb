@@ -145,7 +145,7 @@ Public Class SelectSystem
             mSystems = From oPv As ISystemChild In oSystemChidren Order By oPv.ToString Ascending Select oPv
             For Each oBo As BusinessObject In mSystems
                 If IsaSystem(oBo) Then
-                    AddSubObjects(CType(CType(oBo, ISystem), ISystem), mNode, lRecursion - 1)
+                    AddSubObjects(CType(oBo, ISystem), mNode, lRecursion - 1)
                 End If
             Next
         End If
