@@ -126,7 +126,7 @@ Public Class SelectSystem
     ''' subsystems.
     ''' </summary>
     Private Sub AddSubObjects(ByVal oFF As ISystem, ByVal oTopNode As TreeNode, ByVal lRecursion As Int32)
-        Dim oSystemChidren As ReadOnlyCollection(Of ISystemChild)
+        Dim oSystemChildren As ReadOnlyCollection(Of ISystemChild)
         Dim mNode As TreeNode
         Dim oMyNode As TreeNode
         Dim mSystems As IEnumerable(Of ISystemChild)
@@ -141,8 +141,8 @@ Public Class SelectSystem
             oMyNode = mNode.Nodes.Add("temporary")
             oMyNode.Tag = mMyMarker
         Else
-            oSystemChidren = oFF.SystemChildren
-            mSystems = From oPv As ISystemChild In oSystemChidren Order By oPv.ToString Ascending Select oPv
+            oSystemChildren = oFF.SystemChildren
+            mSystems = From oPv As ISystemChild In oSystemChildren Order By oPv.ToString Ascending Select oPv
             For Each oBo As BusinessObject In mSystems
                 If IsaSystem(oBo) Then
                     AddSubObjects(CType(oBo, ISystem), mNode, lRecursion - 1)
