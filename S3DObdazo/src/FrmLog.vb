@@ -1323,8 +1323,6 @@ Public Class FrmLog
                 If (oEntry.eState <= ErrorStates.ES_Error) And (oEntry.eState >= ErrorStates.ES_Tracking) Then
                     mExcelSheet.cells(mlCurRow, mExcelColSeverity).interior.color = RGB(255, 160, 160)
                 End If
-                'Single column -> Covert in String
-                If Not bMultiColumns Then mExcelSheet.cells(mlCurRow, mExcelColSeverity) = oEntry.sSeverity
             End If
 
             If (mExcelColDebug > 0) And (mLogFields And Fields.Debug) <> 0 Then
