@@ -38,11 +38,7 @@ Public Class ToolStripStatusLabelEllipse
             mText = value
             ' A layout width of 1000000 keeps MeasureString from wrapping. 20 pixels are left as
             ' margin.
-            Dim sngWidth As Single
-            Using g As System.Drawing.Graphics = mFrm.CreateGraphics()
-                sngWidth = g.MeasureString(value, mStrp.Font, 1000000).Width
-            End Using
-            If sngWidth <= mStrp.Width - 20 Then
+            If TextWidth(value) <= mStrp.Width - 20 Then
                 MyBase.Text = value
             Else
                 sNewLabel = ComputeTextSize(value, 0, value.Length - 2)
@@ -62,16 +58,20 @@ Public Class ToolStripStatusLabelEllipse
         End If
         ' CInt rounds halves to even, so 4.5 gives 4.
         lCenter = CInt((lower + upper) * 0.5)
-        Dim sngCenterWidth As Single
-        Using g As System.Drawing.Graphics = mFrm.CreateGraphics()
-            sngCenterWidth = g.MeasureString(sText.Substring(0, lCenter) + "...",
-                 mStrp.Font, 1000000).Width
-        End Using
-        If sngCenterWidth <= mStrp.Width - 20 Then
+        If TextWidth(sText.Substring(0, lCenter) + "...") <= mStrp.Width - 20 Then
             Return ComputeTextSize(sText, lCenter, upper)
         Else
             Return ComputeTextSize(sText, lower, lCenter)
         End If
+    End Function
+
+    ''' <summary>
+    ''' Width of sText in the strip's font, measured with a Graphics that is disposed at once.
+    ''' </summary>
+    Private Function TextWidth(ByVal sText As String) As Single
+        Using g As System.Drawing.Graphics = mFrm.CreateGraphics()
+            Return g.MeasureString(sText, mStrp.Font, 1000000).Width
+        End Using
     End Function
 
 End Class
