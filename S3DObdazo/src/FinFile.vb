@@ -1215,7 +1215,7 @@ Public Class FinFile
                 Dim myMatrix As New Valnovex.SP3D.Common.Middle.Matrix4X4
                 myMatrix.Translate(pos1.Subtract(port2))
                 oBCO3.Transform(myMatrix)
-                pos1 = New Valnovex.SP3D.Common.Middle.Position(port2.X, port2.Y, port2.Z)
+                port2 = New Valnovex.SP3D.Common.Middle.Position(pos1.X, pos1.Y, pos1.Z)
             End If
             ' Each rotation moves the pivot port to the origin, rotates about a global axis and
             ' moves back, so the pivot point stays in place. A missing pivot port counts as an

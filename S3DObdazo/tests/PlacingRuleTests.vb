@@ -76,6 +76,17 @@ Public Class PlacingRuleTests
     End Sub
 
     <Fact>
+    Public Sub ClampHeader_KeepsItsRoutePortOnTheTargetWhenPlacedAwayFromIt()
+        Dim iErrors As Integer = 0
+        Dim placed = Place(iErrors, "SUPPORTOBID 00000100-0000-0000-0000-000000000000",
+                           "BEGIN PARTS-LIST", "PART 1;1;VKK 12.5", "END PARTS-LIST",
+                           "BEGIN CAD-OBJECTS-LIST", "OBJECT 1;10;1;0;0;0;3000;200", "END CAD-OBJECTS-LIST")
+
+        Assert.Equal(0, iErrors)
+        Assert.Equal("(10, 5, 3)", ImportTests.PortAt(placed.Single, "Route"))
+    End Sub
+
+    <Fact>
     Public Sub LeftOverQuantity_IsAddedAtTheSupportPosition()
         Dim iErrors As Integer = 0
         Dim placed = Place(iErrors, "SUPPORTOBID 00000100-0000-0000-0000-000000000000",
