@@ -724,9 +724,10 @@ Public Class frmWitz
                         gFrmLog.Reference(1) = Path.GetFileName(oFif.FullFileName) & " " & oFif.Support.ToString
                         ToolStripStatusLabel1.Text = oNode.Text
                         Application.DoEvents()
-                        ' Returning here neither commits nor aborts, so parts created since the
-                        ' last commit stay in the open transaction.
+                        ' A stop aborts the open transaction, as a No does; batches committed
+                        ' earlier stay committed.
                         If ConfigureHelper.InterruptRequested = ConfigureHelper.MyInterrupts.InterruptRequested Then
+                            ClientServiceProvider.TransactionMgr.Abort()
                             ToolStripStatusLabel1.Text = "Aborted.."
                             Return
                         End If

@@ -78,4 +78,28 @@ Public Class ImportTests
         Assert.Equal("2", CType(ModelObject("S-100").GetPropertyValue("IJUAHgrDesignSupp", "LK_Typ"), PropertyValueString).PropValue)
         oForm.Close()
     End Sub
+
+    <Fact>
+    Public Sub Import_StoppedBeforeTheNextFile_DropsThePartsPlacedSoFar()
+        Dim sCopy As String = Path.Combine(LoadPlant(), "S-100 again.stk")
+        File.Copy(Path.Combine(DataDir, "stk", "S-100.stk"), sCopy)
+        Dim oForm As frmWitz = DropFiles(Nothing, "S-100.stk", sCopy)
+        oForm.CommitIntervall = 0
+        Dim oFirst As FinFile = oForm.trvFINFiles.Nodes(0).Tag
+        Dim bStopped As Boolean = False
+        AddHandler oForm.StatusStrip1.Items(0).TextChanged,
+            Sub()
+                If Not bStopped And oFirst.Status = FinFile.FINStatus.ComponentsPlaced Then
+                    bStopped = True
+                    oForm.btnExitImport.PerformClick()
+                End If
+            End Sub
+
+        oForm.btnImport.PerformClick()
+
+        Assert.True(bStopped)
+        Assert.Equal("Aborted..", StatusText(oForm))
+        Assert.Empty(Components("S-100"))
+        oForm.Close()
+    End Sub
 End Class
