@@ -1153,16 +1153,16 @@ Public Class FinFile
                                 End If
                             Case "HOT"
                                 If oBCO3.SupportsInterface("IJUAhsOperatingLoad") Then
-                                    oBCO3.SetPropertyValue(CStr(Convert.ToDouble(sValue.Replace(".", ",")) * 1000), "IJUAhsOperatingLoad", "OperatingLoad")
+                                    oBCO3.SetPropertyValue(CStr(Double.Parse(sValue, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) * 1000), "IJUAhsOperatingLoad", "OperatingLoad")
                                 End If
                             Case "TRAVEL"
                                 If oBCO3.SupportsInterface("IJUAhsMovement") Then
-                                    oBCO3.SetPropertyValue(sValue.Replace(".", ","), "IJUAhsMovement", "Movement")
+                                    oBCO3.SetPropertyValue(Double.Parse(sValue, System.Globalization.CultureInfo.InvariantCulture.NumberFormat), "IJUAhsMovement", "Movement")
                                 End If
                                 If oBCO3.SupportsInterface("IJUAhsMovementDir") Then
                                     ' A negative travel means down (2). Zero or positive means up
                                     ' (1).
-                                    If Convert.ToDouble(sValue.Replace(".", ",")) < 0 Then
+                                    If Double.Parse(sValue, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) < 0 Then
                                         AsdxDown = "Down"
                                         oBCO3.SetPropertyValue(2, "IJUAhsMovementDir", "MovementDirection")
                                     Else
@@ -1173,16 +1173,16 @@ Public Class FinFile
                             Case "DEVIATION"
                                 ' Only deviations above 25 are stored, as a fraction: 30 becomes
                                 ' 0.3.
-                                If Convert.ToDouble(sValue.Replace(".", ",")) > 25 Then
+                                If Double.Parse(sValue, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) > 25 Then
                                     If oBCO3.SupportsInterface("IJUAhsMaxVariability") Then
-                                        oBCO3.SetPropertyValue(CStr(Convert.ToDouble(sValue.Replace(".", ",")) / 100), "IJUAhsMaxVariability", "MaxVariability")
+                                        oBCO3.SetPropertyValue(CStr(Double.Parse(sValue, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) / 100), "IJUAhsMaxVariability", "MaxVariability")
                                     End If
                                 End If
                             Case "BLOCKPOS"
                                 If oBCO3.SupportsInterface("IJUAhsColumnHeight") And (oInfo.mHeader.StartsWith("FSS") Or oInfo.mHeader.StartsWith("FSP")) Then
                                     ' The block position is in millimetres and adds to the
                                     ' installation length: 0.2 plus 50 gives 0.25.
-                                    oBCO3.SetPropertyValue(Einbaumass + Convert.ToDouble(sValue.Replace(".", ",")) / 1000, "IJUAhsColumnHeight", "ColumnHeight")
+                                    oBCO3.SetPropertyValue(Einbaumass + Double.Parse(sValue, System.Globalization.CultureInfo.InvariantCulture.NumberFormat) / 1000, "IJUAhsColumnHeight", "ColumnHeight")
                                 End If
                         End Select
                     End If

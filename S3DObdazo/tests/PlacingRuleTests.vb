@@ -62,7 +62,7 @@ Public Class PlacingRuleTests
         Dim placed = Place(iErrors, "SUPPORTOBID 00000200-0000-0000-0000-000000000000",
                            "BEGIN PARTS-LIST", "PART 1;1;FHD 10.20-5", "END PARTS-LIST",
                            "BEGIN CAD-OBJECTS-LIST", "OBJECT 1;10;1;90;0;0;3000;200", "END CAD-OBJECTS-LIST",
-                           "BEGIN ASSEMBLY-DATA", "FH_TYP 3", "HOT 12", "TRAVEL -20", "END ASSEMBLY-DATA")
+                           "BEGIN ASSEMBLY-DATA", "FH_TYP 3", "HOT 12.5", "TRAVEL -20.5", "END ASSEMBLY-DATA")
 
         Assert.Equal(0, iErrors)
         Dim oHanger As SupportComponent = placed.Single
@@ -70,7 +70,8 @@ Public Class PlacingRuleTests
         Assert.Equal("(20, 0, 3)", PosToString(oHole.Origin))
         Assert.Equal("(20, 0, 2.9)", PosToString(oHanger.Ports.Single(Function(p) p.Name = "RodEnd").Origin))
         Assert.Equal(-1, oHole.XAxis.X, 9)
-        Assert.Equal(12000, CType(oHanger.GetPropertyValue("IJUAhsOperatingLoad", "OperatingLoad"), PropertyValueDouble).PropValue.Value)
+        Assert.Equal(12500, CType(oHanger.GetPropertyValue("IJUAhsOperatingLoad", "OperatingLoad"), PropertyValueDouble).PropValue.Value)
+        Assert.Equal(-20.5, CType(oHanger.GetPropertyValue("IJUAhsMovement", "Movement"), PropertyValueDouble).PropValue.Value)
         Assert.Equal(2, CType(oHanger.GetPropertyValue("IJUAhsMovementDir", "MovementDirection"), PropertyValueCodelist).PropValue)
         Assert.Equal("3", CType(ModelObject("S-200").GetPropertyValue("IJUAHgrDesignSupp", "FH_TYP"), PropertyValueString).PropValue)
     End Sub
