@@ -220,7 +220,7 @@ Public Class frmWitz
 
     ''' <summary>
     ''' Must build the same name as WriteFinFile, or the View File entry looks for a file that was
-    ''' never written. sDir is concatenated as is, so it has to end with a backslash.
+    ''' never written. sDir and the name are joined with Path.Combine.
     ''' </summary>
     Private Function CreateFinFileName(oNode As TreeNode, sDir As String) As String
         Dim oBo As Valnovex.SP3D.Common.Middle.BusinessObject = oNode.Tag
@@ -516,6 +516,10 @@ Public Class frmWitz
                     ClientServiceProvider.SelectSet.SelectedObjects.Clear()
                     ClientServiceProvider.SelectSet.SelectedObjects.Add(oNode.Tag)
                 Case "write"
+                    If Not Directory.Exists(txtExportDir.Text) Then
+                        ToolStripStatusLabel1.Text = "Directory does not exist: " & txtExportDir.Text
+                        Return
+                    End If
                     Dim iprocessed As Integer = 0, iError As Integer = 0
                     WriteFinFile(oNode, txtExportDir.Text, iprocessed, iError)
                     If iError > 0 Then

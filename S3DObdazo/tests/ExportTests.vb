@@ -125,7 +125,12 @@ Public Class ExportTests
         oForm.txtExportDir.Text = sConfig
         Dim sViewed As String = Path.Combine(sConfig, "viewed.txt")
         UseCopyingEditor(sConfig, sViewed)
+        oForm.txtExportDir.Text = ""
+        ImportMenuTests.Choose(oForm, oForm.trvExport.Nodes(0), "write", "trvExport", "menuChoiceExport")
+        Assert.Equal("Directory does not exist: ", StatusText(oForm))
+        Assert.False(File.Exists("S-101.fin"))
 
+        oForm.txtExportDir.Text = sConfig
         ImportMenuTests.Choose(oForm, oForm.trvExport.Nodes(0), "write", "trvExport", "menuChoiceExport")
         Assert.Equal("File written.", StatusText(oForm))
         Assert.True(File.Exists(Path.Combine(sConfig, "S-101.fin")))
