@@ -326,8 +326,8 @@ namespace Valnovex.SP3D.Content.Support.Symbols
 
                     sg = new SymbolGeometryHelper();
                     // The two extension plates are placed symmetrically at -xCent and xCent, at
-                    // the reduced height minus the gap.
-                    sg.ActivePosition = new Position(-xCent, extensionPlateAxialPosition, height - extensionGap);
+                    // the reduced height.
+                    sg.ActivePosition = new Position(-xCent, extensionPlateAxialPosition, height);
                     Projection3d extPlate1 = sg.CreateBox(null, extensionPlateThickness, extensionPlateLength, extensionPlateHeight);
                     Matrix4X4 transform = new Matrix4X4();
                     // The tilt about X is applied before the placement matrix, as in the channel.
@@ -337,7 +337,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     outputs.Add(outputName + "ExtPlate 1", extPlate1);
 
                     sg = new SymbolGeometryHelper();
-                    sg.ActivePosition = new Position(xCent, extensionPlateAxialPosition, height - extensionGap);
+                    sg.ActivePosition = new Position(xCent, extensionPlateAxialPosition, height);
                     Projection3d extPlate2 = sg.CreateBox(null, extensionPlateThickness, extensionPlateLength, extensionPlateHeight);
                     transform = new Matrix4X4();
                     transform.Rotate(extensionPlateAngle, new Vector(1, 0, 0));

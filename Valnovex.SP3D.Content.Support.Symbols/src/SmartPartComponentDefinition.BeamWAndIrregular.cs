@@ -148,9 +148,9 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                         extensionPlatePosition = -(extensionWidth / 2) - extensionPlateThickness / 2 - webThickness1;
 
                     oHelper = new SymbolGeometryHelper();
-                    // The plate base sits at steelHeight1 - extensionGap. Since steelHeight1 was
-                    // already reduced by the gap, this is the full height minus twice the gap.
-                    oHelper.ActivePosition = new Position(-extensionPlatePosition, extensionPlateAxialPosition, steelHeight1 - extensionGap);
+                    // The plate base sits on the wall top, steelHeight1, which was already reduced
+                    // by the gap, as in DrawBeam_T and DrawBeam_B2BL.
+                    oHelper.ActivePosition = new Position(-extensionPlatePosition, extensionPlateAxialPosition, steelHeight1);
                     oHelper.SetOrientation(new Vector(-1, 0, 0), new Vector(0, 1, 0));
                     Projection3d extPlate1 = oHelper.CreateBox(null, extensionPlateThickness, extensionPlateLength, extensionPlateHeight);
 
@@ -166,7 +166,7 @@ namespace Valnovex.SP3D.Content.Support.Symbols
                     outputs.Add(outputName + "ExtPlate 1", extPlate1);
 
                     oHelper = new SymbolGeometryHelper();
-                    oHelper.ActivePosition = new Position(extensionPlatePosition, extensionPlateAxialPosition, steelHeight1 - extensionGap);
+                    oHelper.ActivePosition = new Position(extensionPlatePosition, extensionPlateAxialPosition, steelHeight1);
                     oHelper.SetOrientation(new Vector(-1, 0, 0), new Vector(0, 1, 0));
                     Projection3d extPlate2 = oHelper.CreateBox(null, extensionPlateThickness, extensionPlateLength, extensionPlateHeight);
 
