@@ -122,7 +122,6 @@ Public Class ExportTests
         Dim sConfig As String = LoadPlant()
         Dim oForm As frmWitz = StartCommand(Nothing, "S-101")
         oForm.FileNameCreation = frmWitz.FileNameCreationMode.UseName
-        oForm.txtExportDir.Text = sConfig
         Dim sViewed As String = Path.Combine(sConfig, "viewed.txt")
         UseCopyingEditor(sConfig, sViewed)
         oForm.txtExportDir.Text = ""
